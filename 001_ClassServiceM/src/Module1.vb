@@ -3,7 +3,7 @@ Option Explicit On
 
 
 
-Module Module1
+Public Module Module1
     
     Public Enum ZALVOVIA_DATA_TYPE
         T_BOOL = 1
@@ -27,20 +27,60 @@ Module Module1
         Public Type As ZALVOVIA_DATA_TYPE
     End Class
     ' OLD STYLE DECLARATION
-    Declare Function ZALVOVIA_ReadValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByRef nType As UInt16, ByRef sValue As String) As Integer
-    Declare Function ZALVOVIA_WriteValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByVal nType As UInt16, ByRef sValue As String) As Integer
-    Declare Function ZALVOVIA_ReadDeviceId Lib "rkplib.dll" (ByRef sDeviceId As String) As Integer
+    Declare Function ZALVOVIA_ReadValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByRef nType As UInt16, ByVal sValue As String) As Integer
+    Declare Function ZALVOVIA_WriteValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByVal nType As UInt16, ByVal sValue As String) As Integer
+    Declare Function ZALVOVIA_ReadDeviceId Lib "rkplib.dll" (ByVal sDeviceId As String) As Integer
 
-    Declare Function ZALVOVIA_AddToSupervisionCommunication Lib "rkplib.dll" (ByRef vlist As String) As Integer
-    Declare Function ZALVOVIA_DeleteFromSupervisionCommunication Lib "rkplib.dll" (ByRef vlist As String, ByVal startIndex As Integer) As Integer
+    Declare Function ZALVOVIA_AddToSupervisionCommunication Lib "rkplib.dll" (ByVal vlist As String) As Integer
+    Declare Function ZALVOVIA_DeleteFromSupervisionCommunication Lib "rkplib.dll" (ByVal vlist As String, ByVal startIndex As Integer) As Integer
 
-    Declare Function ConvertToDouble Lib "rkplib.dll" (ByRef sValue As String) As Double
-    Declare Function FormatDouble Lib "rkplib.dll" (ByRef sDestValue As String, ByVal x As Double, ByVal nDecs As UInt32) As Integer
+    Declare Function ConvertToDouble Lib "rkplib.dll" (ByVal sValue As String) As Double
+    Declare Function FormatDouble Lib "rkplib.dll" (ByVal sDestValue As String, ByVal x As Double, ByVal nDecs As UInt32) As Integer
 
-    Declare Function ZALVOVIA_GetVarValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByRef nType As UInt16, ByRef sValue As String) As Integer
-    Declare Function ZALVOVIA_SetVarValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByVal nType As UInt16, ByRef sValue As String, ByVal nMaxSize As UInt32) As Integer
+    Declare Function ZALVOVIA_GetVarValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByRef nType As UInt16, ByVal sValue As String) As Integer
+    Declare Function ZALVOVIA_SetVarValue Lib "rkplib.dll" (ByVal nAddr As UInt16, ByVal nType As UInt16, ByVal sValue As String, ByVal nMaxSize As UInt32) As Integer
 
-    Declare Function ZALVOVIA_EvalExpr Lib "rkplib.dll" (ByRef sExpr As String) As Integer
+    Declare Function ZALVOVIA_EvalExpr Lib "rkplib.dll" (ByVal sExpr As String) As Integer
+
+    ' The rest of the device library's calls, which the program (VbReel1) makes through this
+    ' module under the name ZalvoviaLib.
+    Declare Function GetCommPortList Lib "rkplib.dll" (ByVal sPortList As String) As Integer
+    Declare Function ZALVOVIA_Open Lib "rkplib.dll" (ByVal sConnection As String) As Integer
+    Declare Function ZALVOVIA_Close Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_Terminate Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_GetCommStatus Lib "rkplib.dll" (ByRef nLink As Int16, ByRef nTx As Int16, ByRef nRx As Int16) As Integer
+    Declare Function ZALVOVIA_GetLogData Lib "rkplib.dll" (ByVal sLine As String) As Integer
+    Declare Function ZALVOVIA_SetIniVar Lib "rkplib.dll" (ByVal sName As String, ByVal sValue As String) As Integer
+    Declare Function ZALVOVIA_GetDirtyFlag Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_ResetDirtyFlag Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_EvalExprOnline Lib "rkplib.dll" (ByVal sExpr As String) As Integer
+    Declare Function ZALVOVIA_GetVarsInExpr Lib "rkplib.dll" (ByVal sExpr As String, ByVal sVars As String) As Integer
+    Declare Function ZALVOVIA_GetTransferStatus Lib "rkplib.dll" (ByRef nStatus As UInt16, ByRef nPercent As UInt16) As Integer
+    Declare Function ZALVOVIA_ReadValues Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_WriteValues Lib "rkplib.dll" (ByVal sVarList As String) As Integer
+    Declare Function ZALVOVIA_GetTransferErrorCount Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_GetTransferErrorList Lib "rkplib.dll" (ByVal sAddrList As String) As Integer
+    Declare Function ZALVOVIA_DownloadFirmware Lib "rkplib.dll" (ByVal sFileName As String, ByVal nFileId As UInt16, ByVal sProtocol As String, ByVal sFilter As String, ByVal nSelect As UInt16) As Integer
+    Declare Function ZALVOVIA_Delay Lib "rkplib.dll" (ByVal nMsec As Integer) As Integer
+    Declare Function ZALVOVIA_AbortFileTransfer Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_ReadPendingAlarmList Lib "rkplib.dll" (ByVal sAlarmList As String) As Integer
+    Declare Function ZALVOVIA_ReadHistoricalAlarmList Lib "rkplib.dll" (ByVal sAlarmList As String) As Integer
+    Declare Function ZALVOVIA_AcknowledgePendingAlarm Lib "rkplib.dll" (ByVal nAlarmId As UInt16) As Integer
+    Declare Function ZALVOVIA_DeleteAllHistoricalAlarms Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_GetLocalTime Lib "rkplib.dll" (ByVal sDateTime As String) As Integer
+    Declare Function ZALVOVIA_ReadDateTime Lib "rkplib.dll" (ByVal sDateTime As String) As Integer
+    Declare Function ZALVOVIA_WriteDateTime Lib "rkplib.dll" (ByVal sDateTime As String) As Integer
+    Declare Function ZALVOVIA_ReadSupervisionData Lib "rkplib.dll" (ByVal vlist As String) As Integer
+    Declare Function ZALVOVIA_StartSupervisionCommunication Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_SuspendSupervisionCommunication Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_ReadDataSet Lib "rkplib.dll" (ByVal sTrackList As String, ByVal nCycleStampId As UInt32) As Integer
+    Declare Function ZALVOVIA_GetDataSet Lib "rkplib.dll" (ByRef nValues As Single) As Integer
+    Declare Function ZALVOVIA_SetDataSource Lib "rkplib.dll" (ByVal nSource As Integer) As Integer
+    Declare Function ZALVOVIA_SetDataFilePage Lib "rkplib.dll" (ByVal nStart As Integer, ByVal nSamples As Integer, ByVal nTracks As Integer) As Integer
+    Declare Function ZALVOVIA_ReadDataFilePage Lib "rkplib.dll" (ByRef nValues As Single) As Integer
+    Declare Function ZALVOVIA_CheckTrackFile Lib "rkplib.dll" (ByVal sTrackNames As String) As Integer
+    Declare Function ZALVOVIA_DeleteTrackFile Lib "rkplib.dll" () As Integer
+    Declare Function ZALVOVIA_ExportTrackFile Lib "rkplib.dll" (ByVal sFileName As String, ByVal sHeader As String) As Integer
 
     Private TypeNameArray() As String =
     {"(none)", "Bool", "Int8", "UInt8", "Int16", "UInt16", "Int32", _

@@ -1553,7 +1553,7 @@ Module DeviceXml
         v1 = v0
 
         ' DataIndex is the DataObjectTable position found by GetVarInfo while parsing.
-        row1 = DataObjectTable(ItemIndex)
+        row1 = DataObjectTable.Rows(ItemIndex)
 
         If Addr = DataObjectType.T_FLOAT32 Or Addr = DataObjectType.T_FLOAT64 Then
             ' A float without a unit is shown with only the menu node's additional decimals.
@@ -1759,7 +1759,7 @@ Module DeviceXml
         Dim s1 As String = ""
         Dim s2 As String = ""
 
-        Row = MenuTreeTable(btn.Tag)
+        Row = MenuTreeTable.Rows(btn.Tag)
 
         ' Supervision is paused while the view is handled and restarted afterwards.
         SuspendSupervisionData()
@@ -1792,7 +1792,7 @@ Module DeviceXml
         ' are refreshed because the function may have changed values.
         SuspendSupervisionData()
         If IniVar.mIniVar.IsAlive Then
-            addr = MenuTreeTable(btn.Tag)!Address
+            addr = MenuTreeTable.Rows(btn.Tag)!Address
             functionAddr = addr
             Dim mFunctionDialog As New FunctionDialog
             mFunctionDialog.FunctionAddr = functionAddr
@@ -1827,7 +1827,7 @@ Module DeviceXml
         Form1.ErrorProvider1.SetError(edit, "")
 
         If e.KeyChar = ChrW(Keys.Escape) Then 'è un escape
-            Row = MenuTreeTable(edit.Tag)
+            Row = MenuTreeTable.Rows(edit.Tag)
             edit.Text = Row!EditText
             edit.BackColor = SystemColors.Window
             mEditCtrl = Nothing
@@ -1838,7 +1838,7 @@ Module DeviceXml
             Dim s As String = "", v As Double, v0 As Double, v1 As Double, v2 As Double, ix As UInt16, ptype As UInt16
             Dim rExpr As String, vExpr As String
 
-            Row = MenuTreeTable(edit.Tag)
+            Row = MenuTreeTable.Rows(edit.Tag)
             ix = Row("Address")
             rExpr = Row("WriteExpr") & ""
             vExpr = Row("VisExpr") & ""
@@ -2010,7 +2010,7 @@ Module DeviceXml
         If mEditCtrl2 Is Nothing Then Return
 
         ii = edit.Tag
-        If IsValidEntry(MenuTreeTable(ii), edit.Text, s) = False Then
+        If IsValidEntry(MenuTreeTable.Rows(ii), edit.Text, s) = False Then
             e.Cancel = True
             edit.Select(0, edit.Text.Length)
             Form1.ErrorProvider1.SetError(edit, s)
@@ -2040,7 +2040,7 @@ Module DeviceXml
         If [readOnly] Then [readOnly] = False : Return
 
         Dim ctrl As ComboBox = CType(sender, ComboBox)
-        Dim Row As DataRow = MenuTreeTable(CType(ctrl.Tag, Integer))
+        Dim Row As DataRow = MenuTreeTable.Rows(CType(ctrl.Tag, Integer))
         Dim ConfigJbsAddr As UInt16 = Row!Address
         Dim ConfigJbsV0 As String = Row!Value
         Dim ConfigJbsV1 As String = ctrl.Text
@@ -2734,7 +2734,7 @@ Module DeviceXml
     Public Function checkSupervisionRequest(ByVal Index As Integer) As Boolean
         Dim BaseId As String = XlatMenuIndex(MenuTreeTable.Rows(Index)("MenuID"))
         Try
-            If Form1.synopticObj.isSynopticOpen Then Return True
+            If Form1.synopticObj.running Then Return True
         Catch ex As Exception
 
         End Try

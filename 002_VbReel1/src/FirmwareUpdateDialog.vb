@@ -121,7 +121,7 @@ Public Class FirmwareUpdateDialog
                     Select Case xmlreader.Name
                         Case "DeviceModule"
                             moduleTypeName = xmlreader.GetAttribute("typename")
-                            ServiceFunctions.MyTryParseUInt32(xmlreader.GetAttribute("moduleMask"), moduleMask)
+                            MyTryParseUInt32(xmlreader.GetAttribute("moduleMask"), moduleMask)
                         Case "File"
                             ' File elements beyond the 64 slots of tempFileArray are ignored.
                             If (tempFileNum < 64) Then
@@ -156,7 +156,7 @@ Public Class FirmwareUpdateDialog
                                     ' must follow a File element that has a file type; with no
                                     ' saved entry, tempFileNum - 1 is -1.
                                     With tempFileArray(tempFileNum - 1)
-                                        ServiceFunctions.MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devVerID)
+                                        MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devVerID)
                                         Dim devVerType = DeviceXml.XlatType(xmlreader.GetAttribute("dataType"))
                                         .DeviceVersion = "---"
                                         devVer = Space$(256)
@@ -166,7 +166,7 @@ Public Class FirmwareUpdateDialog
                                     End With
                                 Case "DeviceFileMapping"
                                     With tempFileArray(tempFileNum - 1)
-                                        ServiceFunctions.MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devContentMapID)
+                                        MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devContentMapID)
                                         Dim devContentType = DeviceXml.XlatType(xmlreader.GetAttribute("dataType"))
                                         .MappingId = "---"
                                         devContent = Space$(256)
@@ -182,7 +182,7 @@ Public Class FirmwareUpdateDialog
                                         End If
                                     End With
                                 Case "FoundModules"
-                                    ServiceFunctions.MyTryParseUInt16(xmlreader.GetAttribute("internalId"), foundModulesID)
+                                    MyTryParseUInt16(xmlreader.GetAttribute("internalId"), foundModulesID)
                                 Case Else
                             End Select
                         Case "DeviceContentMapEntry"

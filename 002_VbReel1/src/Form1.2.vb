@@ -42,7 +42,7 @@ Partial Public Class Form1
 
             ' Set only when the link status changes. TestConnButton_Click reads it to decide
             ' between disconnect and connect.
-            mIniVar.IsAlive = CommLinkStatus = LinkStatus.Online
+            mIniVar.IsAlive = CommLinkStatus = LinkStatus.CONNECTED
 
         End If
 
@@ -110,7 +110,7 @@ Partial Public Class Form1
 
             ' Alive needs a non-empty DeviceName as well as an online link. Clearing the device
             ' name therefore disables the device menus on the next pass.
-            mIniVar.Alive = (Len(mIniVar.DeviceName) > 0) And (CommLinkStatus = LinkStatus.Online)
+            mIniVar.Alive = (Len(mIniVar.DeviceName) > 0) And (CommLinkStatus = LinkStatus.CONNECTED)
 
             mIniVar.UnknownDevice = mIniVar.DeviceName = "Unknown"
 
@@ -172,7 +172,7 @@ Partial Public Class Form1
 
             Dim bOn As Boolean
 
-            bOn = (CommLinkStatus = LinkStatus.Online)
+            bOn = (CommLinkStatus = LinkStatus.CONNECTED)
 
             If bOn <> LastOnLineStatus Then
                 ' The button text follows the raw link state, while the menus follow Alive, which
@@ -328,6 +328,7 @@ Partial Public Class Form1
         End If
 
         ExtractDeviceVars(Trim0(tmp), mIniVar.DeviceID, mIniVar.DeviceVersion, mIniVar.DeviceName)
+        LoadDeviceDefinition()
 
         AutoCloseDialog.MsgBoxEx("Connection Successful!", MsgBoxStyle.Information, "Connect", 3)
 

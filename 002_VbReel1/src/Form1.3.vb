@@ -605,6 +605,7 @@ OffLineSkip:
     End Sub
 
     Private Sub InitialDataSetup()
+        LoadDeviceDefinition()
         ' The flag is cleared before the setup choice and again after a workspace load, because
         ' loading sets values.
         ZALVOVIA_ResetDirtyFlag()

@@ -195,7 +195,7 @@ Partial Public Class Form1
     End Sub
 #Region "Write/Read Data to/from Device"
 
-    Private Sub WithXMLDefaultsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub WithXMLDefaultsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles WithXMLDefaultsToolStripMenuItem.Click
         Dim varId As UShort
         Dim varSize As UShort
         Dim varType As UShort
@@ -269,7 +269,7 @@ Partial Public Class Form1
         Timer3.Enabled = True
     End Sub
 
-    Private Sub Timer3_Tick(sender As System.Object, e As System.EventArgs)
+    Private Sub Timer3_Tick(sender As System.Object, e As System.EventArgs) Handles Timer3.Tick
         ' The interval is reset first so retries run at 1000 ms whatever delay the first start was
         ' given.
         Timer3.Interval = 1000

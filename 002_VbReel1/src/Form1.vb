@@ -105,4 +105,269 @@ Partial Public Class Form1
             MyBase.Dispose(disposing)
         End Try
     End Sub
+    ''' <summary>
+    ''' Reads the settings (window placement, folders, connection, last device, language, last
+    ''' workspace), makes the folders the program writes into and arms the startup connection
+    ''' (Timer2). A workspace file named on the command line is opened by that first tick.
+    ''' </summary>
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+        IniLoad()
+        With mIniVar
+            If Not .WindowSize.IsEmpty Then
+                StartPosition = FormStartPosition.Manual
+                Location = .WindowLocation
+                Size = .WindowSize
+            End If
+            WindowState = .WindowState
+            IO.Directory.CreateDirectory(.TempDir & "\Xml")
+            IO.Directory.CreateDirectory(.TempDir & "\Firmware")
+            ZALVOVIA_SetIniVar("Temp Dir", .TempDir)
+        End With
+        mDT1BackColor = DateTime1.BackColor
+        InitGridView(DataGridViewA0, mAlarmColumnDefs)
+        InitGridView(DataGridViewA1, mAlarmColumnDefs)
+        If My.Application.CommandLineArgs.Count > 0 Then mAutoLoadFileName = My.Application.CommandLineArgs(0)
+        If mIniVar.DeviceName <> "" Then LoadDeviceDefinition()
+        Timer1.Interval = TIMER1_INTERVAL
+        Timer1.Enabled = True
+        Timer2.Enabled = True
+    End Sub
+
+    Private mLoadedDevice As String = ""
+
+    ''' <summary>
+    ''' Loads the definition of the device that mIniVar names, for its version, from the newest
+    ''' package in ConfigDir, and builds the Device Menu tree from it. Nothing is reloaded while the
+    ''' same device stays, so its values in the variable table are kept.
+    ''' </summary>
+    Private Function LoadDeviceDefinition() As Boolean
+        Dim Version As String = IIf(mIniVar.DeviceVersion <> "", mIniVar.DeviceVersion, mIniVar.DeviceFileVersion)
+        If mIniVar.DeviceName & ";" & Version = mLoadedDevice Then Return True
+        mLoadedDevice = ""
+        IO.Directory.CreateDirectory(mIniVar.UserConfigDir & "\" & mIniVar.DeviceName)
+        Cursor = Cursors.WaitCursor
+        RescanDeviceFiles()
+        If Not GetCompatibleDeviceFileName(mIniVar.DeviceFileName, mIniVar.DeviceFileVersion, Version, mIniVar.PackageVersion) OrElse Not ReadDeviceDefinitionFile() Then
+            Cursor = Cursors.Default
+            ErrorBox2("Cannot open Device Data Definition file (default.xml)", "for this Device: " & FormatDeviceName(mIniVar.DeviceID, mIniVar.DeviceName, Version))
+            Return False
+        End If
+        BuildMenuTree()
+        Cursor = Cursors.Default
+        mLoadedDevice = mIniVar.DeviceName & ";" & Version
+        Return True
+    End Function
+
+#Region "File Menu"
+
+    ''' <summary>
+    ''' A workspace with no file: the connection, the connected device's identity and definition,
+    ''' then data setup from the device.
+    ''' </summary>
+    Private Sub NewToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NewToolStripMenuItem.Click
+        Dim Dlg As New CommSettingsDialog
+        If Dlg.ShowDialog() <> DialogResult.OK Then Return
+        SetConnectionParams(Dlg.ConnectionString)
+        If Dlg.WorkOffLine Then
+            mIniVar.OffLine = True
+            Return
+        End If
+        mIniVar.ProjectFileName = ""
+        mIniVar.DeviceID = Dlg.DeviceID
+        mIniVar.DeviceName = Dlg.DeviceName
+        mIniVar.DeviceVersion = Dlg.DeviceVersion
+        mIniVar.OffLine = False
+        InitialDataSetup()
+    End Sub
+
+    ''' <summary>
+    ''' Opens a workspace (the one named on the command line, or one chosen here): its project line
+    ''' gives the device and the connection, which is then made as at start; off-line the file's
+    ''' values are loaded without a device.
+    ''' </summary>
+    Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click
+        Dim FileName As String = mAutoLoadFileName
+        mAutoLoadFileName = ""
+        If FileName = "" Then
+            Dim Dlg As New OpenFileDialog
+            Dlg.Filter = "Workspace Files|*.xml|All Files|*.*"
+            Dlg.Title = "Open Device Workspace..."
+            If Dlg.ShowDialog() <> DialogResult.OK Then Return
+            FileName = Dlg.FileName
+        End If
+        If Not LoadDeviceWorkspaceFile(FileName, 0) Then Return
+        mIniVar.ProjectFileName = FileName
+        mIniVar.DeviceVersion = mIniVar.DeviceFileVersion
+        LoadDeviceDefinition()
+        If mIniVar.OffLine Then
+            LoadDeviceWorkspaceFile(FileName, 1)
+            ZALVOVIA_ResetDirtyFlag()
+            RedrawEditablePanel()
+            UpdateMenuTreeVisibility()
+        Else
+            Timer2_Tick(sender, e)
+        End If
+    End Sub
+
+    Private Sub SaveToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveToolStripMenuItem.Click
+        If Len(mIniVar.ProjectFileName) = 0 Then
+            SaveAsToolStripMenuItem_Click(sender, e)
+        Else
+            SaveDeviceWorkspaceFile(mIniVar.ProjectFileName)
+        End If
+    End Sub
+
+    Private Sub SaveAsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveAsToolStripMenuItem.Click
+        Dim Dlg As New SaveFileDialog
+        Dlg.Filter = "Workspace Files|*.xml|All Files|*.*"
+        Dlg.Title = "Save Device Workspace As..."
+        If Dlg.ShowDialog() = DialogResult.OK Then
+            SaveDeviceWorkspaceFile(Dlg.FileName)
+            mIniVar.ProjectFileName = Dlg.FileName
+        End If
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
+        Close()
+    End Sub
+
+#End Region
+
+#Region "Device Data"
+
+    ' Read Data from Device
+    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ReadDataMenuItem3.Click
+        SuspendSupervisionData()
+        UpdateDeviceData()
+        RedrawEditablePanel()
+        UpdateMenuTreeVisibility()
+        StartSupervisionCommunication(1000)
+    End Sub
+
+    ''' <summary>
+    ''' Reads every variable from the device into the variable table and lists those the device
+    ''' could not give.
+    ''' </summary>
+    Public Sub UpdateDeviceData()
+        Dim Dlg As New DataTransferDialog
+        Dlg.SetReadVars()
+        Dlg.ShowDialog()
+        If Dlg.DialogResult = DialogResult.OK Then
+            If ZALVOVIA_GetTransferErrorCount() > 0 Then
+                Dim Dlg1 As New TransferErrorDialog
+                Dlg1.ShowDialog()
+            End If
+        Else
+            ErrorBox("Cannot read Device Data")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Opens the synoptic of the current device, not modal and one at a time; synopticObj keeps it
+    ''' so that supervision goes on while it is open.
+    ''' </summary>
+    Private Sub SupervisorToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SupervisorToolStripMenuItem.Click
+        If synopticObj IsNot Nothing AndAlso synopticObj.running Then
+            synopticObj.Activate()
+            Return
+        End If
+        Dim Dlg As New ClassServiceM.DataObjectDialog
+        With Dlg.exchangeData
+            .TempDir = mIniVar.TempDir
+            .ConfigDir = mIniVar.ConfigDir
+            .PackageVersion = mIniVar.PackageVersion
+            .DeviceName = mIniVar.DeviceName
+            .LanguageID = mIniVar.LanguageID
+        End With
+        synopticObj = Dlg
+        Dlg.Show()
+    End Sub
+
+#End Region
+
+#Region "Tabs"
+
+    Private Sub UpdateDeviceInfo()
+        With DataGridView1.Rows
+            .Clear()
+            .Add("Device ID", mIniVar.DeviceID)
+            .Add("Device Name", mIniVar.DeviceName)
+            .Add("Device Version", mIniVar.DeviceVersion)
+            .Add("Data Model File", mIniVar.DeviceFileName)
+            .Add("Data Model Version", mIniVar.DeviceFileVersion)
+            .Add("Package Version", mIniVar.PackageVersion)
+            .Add("Connection", mIniVar.ConnectionString)
+            .Add("Protocol", mIniVar.ProtocolType)
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' The port list, the baud rates and the address, as CommSettingsDialog_Load shows them.
+    ''' </summary>
+    Private Sub UpdateCommParams()
+        Dim buf As String = Space(256)
+        GetCommPortList(buf)
+        With cboPort
+            .Items.Clear()
+            .Items.AddRange(Split(Trim0(buf), "|"))
+            .SelectedIndex = .Items.IndexOf("COM" & mIniVar.CommPort)
+        End With
+        With cboBaud
+            .Items.Clear()
+            .Items.AddRange(Split("115200|57600|38400|19200|9600", "|"))
+            .SelectedIndex = .Items.IndexOf(CStr(mIniVar.BaudRate))
+        End With
+        txtAddress.Text = mIniVar.DeviceAddr
+    End Sub
+
+    ''' <summary>
+    ''' Fills the pending (0) or historical (1) alarm grid, one row per alarm record
+    ''' "ID;State;Type;Occurred;Acknowledged;Cleared", with the Alert's code and text as Error.
+    ''' </summary>
+    Private Sub UpdateAlarmList(AlarmType As ALARM_TYPE)
+        Dim dgv As DataGridView = IIf(AlarmType = ALARM_TYPE.active, DataGridViewA0, DataGridViewA1)
+        Dim List As String = ""
+        Dim Code As String = "", Descr As String = ""
+        dgv.Rows.Clear()
+        If ReadAlarmList(AlarmType, List) = 0 Then Return
+        For Each Rec As String In Split(List, "|")
+            Dim f() As String = Split(Rec, ";")
+            If f.Length < 6 Then Continue For
+            If Not XlatAlarmText(f(0), Code, Descr) Then
+                Code = ""
+                Descr = ""
+            End If
+            dgv.Rows.Add(f(0), f(1), f(2), Trim(Code & " " & Descr), f(3), f(4), f(5))
+        Next
+    End Sub
+
+    ' The device clock, shown for 5 s (50 ticks of Timer1)
+    Private Sub UpdateDateTime()
+        Dim buf As String = Space(256)
+        If ZALVOVIA_ReadDateTime(buf) <> 0 Then
+            DateTime2.Text = Trim0(buf)
+        Else
+            DateTime2.Text = ""
+        End If
+        IDT_RSTDT2 = 50
+    End Sub
+
+    Private Sub ButtonReadFromDevice_Click(sender As Object, e As EventArgs) Handles ButtonReadFromDevice.Click
+        UpdateDateTime()
+    End Sub
+
+    ''' <summary>
+    ''' Sets the device clock to this computer's; DateTime1 shows green (written) or red (refused)
+    ''' for 2 s.
+    ''' </summary>
+    Private Sub ButtonWriteDateTime_Click(sender As Object, e As EventArgs) Handles ButtonWriteDateTime.Click
+        Dim buf As String = Space(256)
+        ZALVOVIA_GetLocalTime(buf)
+        DateTime1.Text = Trim0(buf)
+        DateTime1.BackColor = IIf(ZALVOVIA_WriteDateTime(Trim0(buf)) <> 0, Color.Lime, Color.Red)
+        IDT_RSTDT1 = 20
+    End Sub
+
+#End Region
+
 End Class

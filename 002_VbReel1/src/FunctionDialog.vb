@@ -38,7 +38,7 @@ Public Class FunctionDialog
 
         textBox = CType(GroupBox1.Controls("EBox" & CStr(i)), TextBox)
 
-        row = ParamTable(i)
+        row = ParamTable.Rows(i)
 
         Dim msg As String = ""
         If Not DeviceXml.IsValidEntry(row, textBox.Text, msg) Then
@@ -72,7 +72,7 @@ Public Class FunctionDialog
         Dim cnt As Integer
 
         comboBox = CType(GroupBox1.Controls("EBox" & CStr(i)), ComboBox)
-        row = ParamTable(i)
+        row = ParamTable.Rows(i)
         text = "0"
 
         entries = Split(CStr(row("ListData")), "\")

@@ -1087,7 +1087,7 @@ Public Class GraphicDataViewer
                             Select Case param
                                 Case "cycleStamp"
                                     totParamCount += 1
-                                    ServiceFunctions.MyTryParseUInt16(xtr.GetAttribute("internalId"), cycleStampIndernalId)
+                                    MyTryParseUInt16(xtr.GetAttribute("internalId"), cycleStampIndernalId)
                                     If (cycleStampIndernalId <> 0) Then
                                         gotParamsCount += 1
                                     End If
@@ -1099,7 +1099,7 @@ Public Class GraphicDataViewer
                                         updatePeriodDO = 100
                                         gotParamsCount += 1
                                     Else
-                                        ServiceFunctions.MyTryParseUInt16(xtr.GetAttribute("internalId"), paramInternalId)
+                                        MyTryParseUInt16(xtr.GetAttribute("internalId"), paramInternalId)
                                         DeviceXml.XlatType(xtr.GetAttribute("dataType"))
                                         readParamsValue = Space(32 * 8)
                                         readParamResult = ZalvoviaLib.ZALVOVIA_ReadValue(paramInternalId, intParamValue, readParamsValue)

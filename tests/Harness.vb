@@ -1,6 +1,5 @@
 Imports System.Collections.Concurrent
 Imports System.Threading
-Imports VbReel1.IniVar
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -18,6 +17,7 @@ Public Module Ui
     Public Sub Run(Body As Action)
         If UiThread Is Nothing Then
             UiThread = New Thread(Sub()
+                                      AddHandler Application.ThreadException, Sub(sender, e) Dialogs.Seen.Add("EXCEPTION " & e.Exception.ToString())
                                       For Each a As Action In Work.GetConsumingEnumerable()
                                           a()
                                       Next
@@ -186,6 +186,7 @@ End Class
 Public Module Sandbox
     Public Root As String
     Public DeviceFile As String
+    Public ReadOnly BinDir As String = Path.GetDirectoryName(GetType(Sandbox).Assembly.Location)
 
     ''' <summary>
     ''' Closes the program's window, terminates the device library and starts from new settings:
@@ -195,12 +196,12 @@ Public Module Sandbox
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             f.Close()
         Next
-        ZALVOVIA_Terminate()
+        ZalvoviaLib.ZALVOVIA_Terminate()
         Root = Path.Combine(Path.GetTempPath(), "vbreel-tests", Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(Root)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
         DeviceFile = Path.Combine(Root, "device.txt")
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "device.txt"), DeviceFile)
+        File.Copy(Path.Combine(BinDir, "device.txt"), DeviceFile)
         Environment.SetEnvironmentVariable("RKPLIB_DEVICE", DeviceFile)
         Dim ini As String = IniFileName()
         Directory.CreateDirectory(Path.GetDirectoryName(ini))
@@ -228,11 +229,21 @@ Public Module Sandbox
     ''' and, with data setup answered (read from the device), ends connected with the package's
     ''' menus loaded.
     ''' </summary>
-    Public Function StartProgram(Optional KnownDevice As Boolean = True) As Form1
+    ''' <summary>
+    ''' Sets a private field of a form, e.g. the workspace that the command line names (the test
+    ''' runner's own command line must not count as the program's).
+    ''' </summary>
+    Public Sub SetField(Target As Object, Name As String, Value As Object)
+        Target.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Target, Value)
+    End Sub
+
+    Public Function StartProgram(Optional KnownDevice As Boolean = True, Optional AutoLoadFileName As String = "") As Form1
         Fresh(KnownDevice)
         Dialogs.Answer(Of DataDirectionDialog)(Sub(d) d.OK_Button.PerformClick())
-        Dim f As Form1 = My.Forms.Form1
+        Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick())
+        Dim f As Form1 = VbReel1.My.MyProject.Forms.Form1
         f.Show()
+        SetField(f, "mAutoLoadFileName", AutoLoadFileName)
         Pump(Function() Dialogs.Pending() = 0 AndAlso f.LinkStatusLabel1.Text = "Connected" AndAlso Application.OpenForms.Count = 1, 30, "the program to connect")
         Return f
     End Function

@@ -209,6 +209,12 @@ Public Module Sandbox
         If KnownDevice Then lines.AddRange({"DeviceName=SampleDrive", "DeviceID=1001", "DeviceVersion=2.1"})
         File.WriteAllLines(ini, lines)
         mIniVar = New INI_VARS
+        ' A new start of the program: DeviceXml's panel state begins as it does in a new process.
+        For Each field In {("mOverCombo", Nothing), ("mEditCtrl", Nothing), ("mEditCtrl2", Nothing), ("mFocusCtrl", Nothing),
+                        ("mMenuIndex0", CObj(0)), ("mEditAddr", CObj(0US)), ("IDT_RSTCLR", CObj(0)), ("IDT_SETFOCUS", CObj(0)),
+                        ("isSupervisionInitilized", CObj(False)), ("isSupervisionRunning", CObj(False))}
+            GetType(DeviceXml).GetField(field.Item1, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, field.Item2)
+        Next
     End Sub
 
     ''' <summary>

@@ -15,6 +15,7 @@ Public Class StartTests
                    Assert.Equal("Device Menu - SampleDrive 1.0", root.Text)
                    Assert.Equal({"1", "2", "3", "4"}, root.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name).ToArray())
                    Assert.True(f.DeviceToolStripMenuItem.Enabled)
+                   Assert.True(f.TabPage3.Controls.ContainsKey("EBox2"), "the first menu's parameters are drawn")
                End Sub)
     End Sub
 

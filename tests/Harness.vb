@@ -106,6 +106,21 @@ Public Class Dialogs
                      End Function)
     End Sub
 
+    ''' <summary>
+    ''' Answers the next file dialog (Open or Save As) with FileName, as typed and confirmed by a user.
+    ''' </summary>
+    Public Shared Sub ChooseFile(FileName As String)
+        Start()
+        Handlers.Add(Function(f)
+                         If f.GetType().Name <> "DialogForm" Then Return False
+                         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                         Dim owner As Object = f.GetType().GetField("owner", flags).GetValue(f)
+                         CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(owner), Control).Text = FileName
+                         CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(owner), Button).PerformClick()
+                         Return True
+                     End Function)
+    End Sub
+
     Public Shared Function Pending() As Integer
         Return Handlers.Count
     End Function

@@ -143,6 +143,7 @@ Partial Public Class Form1
                 ButtonBar1.Enabled = mIniVar.Alive And Not mIniVar.UnknownDevice
                 ButtonBar2.Enabled = mIniVar.Alive And Not mIniVar.UnknownDevice
                 ButtonBar3.Enabled = mIniVar.Alive And Not mIniVar.UnknownDevice
+                SupervisorToolStripMenuItem.Enabled = mIniVar.Alive And Not mIniVar.UnknownDevice
 
                 ' Send File and firmware update are offered only when the device address is 247.
                 If mIniVar.DeviceAddr = 247 Then

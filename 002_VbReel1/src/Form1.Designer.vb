@@ -337,7 +337,6 @@ Partial Class Form1
         Me.SupervisorToolStripMenuItem.Name = "SupervisorToolStripMenuItem"
         Me.SupervisorToolStripMenuItem.Size = New System.Drawing.Size(223, 22)
         Me.SupervisorToolStripMenuItem.Text = "Synoptic"
-        Me.SupervisorToolStripMenuItem.Visible = False
         '
         'OptionsToolStripMenuItem
         '
@@ -493,7 +492,6 @@ Partial Class Form1
         Me.ButtonBar3.TabIndex = 8
         Me.ButtonBar3.Text = "Synoptic"
         Me.ButtonBar3.UseVisualStyleBackColor = True
-        Me.ButtonBar3.Visible = False
         '
         'ButtonBar0
         '

@@ -187,6 +187,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click
         Dim FileName As String = mAutoLoadFileName
+        Dim AtStart As Boolean = FileName <> ""
         mAutoLoadFileName = ""
         If FileName = "" Then
             Dim Dlg As New OpenFileDialog
@@ -195,7 +196,11 @@ Partial Public Class Form1
             If Dlg.ShowDialog() <> DialogResult.OK Then Return
             FileName = Dlg.FileName
         End If
-        If Not LoadDeviceWorkspaceFile(FileName, 0) Then Return
+        If Not LoadDeviceWorkspaceFile(FileName, 0) Then
+            ' A missing file changes nothing: a start goes on with the settings' connection.
+            If AtStart Then Timer2_Tick(sender, e)
+            Return
+        End If
         mIniVar.ProjectFileName = FileName
         mIniVar.DeviceVersion = mIniVar.DeviceFileVersion
         LoadDeviceDefinition()

@@ -975,7 +975,6 @@ Partial Class Form1
         '
         'ErrorProvider1
         '
-        Me.ErrorProvider1.BlinkRate = 0
         Me.ErrorProvider1.BlinkStyle = System.Windows.Forms.ErrorBlinkStyle.NeverBlink
         Me.ErrorProvider1.ContainerControl = Me
         '

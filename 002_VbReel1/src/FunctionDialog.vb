@@ -740,6 +740,10 @@ Public Class FunctionDialog
                     mFncState = FunctionState.DRAW_OUTS
                 ElseIf res = 1 Then ' need to wait
                     mFncState = FunctionState.WAIT_FUNC
+                Else ' a value was refused: OK writes the values again, Cancel ends
+                    For Each ctrl As Control In Me.Controls
+                        ctrl.Enabled = True
+                    Next
                 End If
             Case FunctionState.WAIT_FUNC
                 res = WaitFunction()

@@ -246,7 +246,7 @@ static dvar *dev[65536];
 static tvar *tbl[65536];
 static struct {
     int loaded, baud, addr, period;
-    char ports[256], port[64], ident[256];
+    char ports[256], port[64], ident[256], path[1024];
     struct timespec mtime;
     off_t size;
 } D;
@@ -357,6 +357,14 @@ static void sync_device(void)
     int cur = -1, i;
     FILE *f;
     if (!fn || stat(fn, &st)) return;
+    if (D.loaded && strcmp(fn, D.path)) { /* another file: another device, as that file gives it */
+        for (i = 0; i < 65536; i++)
+            if (dev[i]) { free(dev[i]->val); free(dev[i]->line); free(dev[i]); dev[i] = NULL; }
+        for (i = 0; i < 4; i++) { free(sec_text[i].s); sec_text[i] = (sbuf){0}; }
+        nwaves = nstages = npend = nhist = 0;
+        clock_offset = 0;
+        D.loaded = 0;
+    }
     if (D.loaded && st.st_mtim.tv_sec == D.mtime.tv_sec && st.st_mtim.tv_nsec == D.mtime.tv_nsec &&
         st.st_size == D.size)
         return;
@@ -365,6 +373,7 @@ static void sync_device(void)
     fclose(f);
     D.mtime = st.st_mtim;
     D.size = st.st_size;
+    snprintf(D.path, sizeof D.path, "%s", fn);
     D.ports[0] = D.port[0] = D.ident[0] = 0;
     D.baud = D.addr = 0;
     D.period = 200;

@@ -119,6 +119,8 @@ Partial Public Class Form1
             If mIniVar.Alive <> LastCommStatus Then
 
                 DeviceToolStripMenuItem.Enabled = mIniVar.Alive
+                ' Alive rather than the menu's Enabled, which reads False while a modal dialog
+                ' (data setup at start) is open.
                 If mIniVar.Alive Then
                     ReadDataMenuItem3.Enabled = Not mIniVar.UnknownDevice
                     WriteDataMenuItem8.Enabled = Not mIniVar.UnknownDevice

@@ -212,7 +212,7 @@ Partial Class Form1
         Me.LoadDataToolStripMenuItem.Name = "LoadDataToolStripMenuItem"
         Me.LoadDataToolStripMenuItem.Size = New System.Drawing.Size(194, 22)
         Me.LoadDataToolStripMenuItem.Text = "Load Data from File..."
-        Me.LoadDataToolStripMenuItem.Visible = False
+        Me.LoadDataToolStripMenuItem.Visible = True
         '
         'SaveDataToolStripMenuItem
         '
@@ -727,7 +727,7 @@ Partial Class Form1
         Me.AckAlarm0.TabIndex = 4
         Me.AckAlarm0.Text = "Acknowledge"
         Me.AckAlarm0.UseVisualStyleBackColor = True
-        Me.AckAlarm0.Visible = False
+        Me.AckAlarm0.Visible = True
         '
         'ExportAlarms0
         '

@@ -356,7 +356,16 @@ static void sync_device(void)
     size_t n;
     int cur = -1, i;
     FILE *f;
+    static char last_fn[1024];
     if (!fn || stat(fn, &st)) return;
+    if (strcmp(fn, last_fn)) { /* another device file: nothing of the last device stays */
+        for (i = 0; i < 65536; i++)
+            if (dev[i]) { free(dev[i]->val); free(dev[i]->line); free(dev[i]); dev[i] = NULL; }
+        for (i = 0; i < 4; i++) { free(sec_text[i].s); memset(&sec_text[i], 0, sizeof sec_text[i]); }
+        clock_offset = 0;
+        D.loaded = 0;
+        snprintf(last_fn, sizeof last_fn, "%s", fn);
+    }
     if (D.loaded && st.st_mtim.tv_sec == D.mtime.tv_sec && st.st_mtim.tv_nsec == D.mtime.tv_nsec &&
         st.st_size == D.size)
         return;
@@ -546,9 +555,14 @@ static int dev_write(int a, const char *v, int allow_stage)
     if (!request("Write 0x%04X = %s", a, v)) return 0;
     nv = d && !d->ro ? normalise(d->type, v) : NULL;
     for (func = d && d->type == 13, i = 0; i < nstages; i++) if (stages[i].faddr == a) func = 1;
+    if (nv && func && !allow_stage) { /* a bulk write takes a function address and runs nothing */
+        free(nv);
+        answer(0, "0x%04X function, not run", a);
+        return 1;
+    }
     if (nv && func) {
         for (i = 0; i < nstages; i++) if (stages[i].faddr == a && stages[i].stage == atoi(nv)) st = i;
-        if (st < 0 || !allow_stage) { free(nv); nv = NULL; }
+        if (st < 0) { free(nv); nv = NULL; }
     }
     if (!nv) { answer(1, "0x%04X refused", a); return 0; }
     free(d->val);

@@ -555,9 +555,14 @@ static int dev_write(int a, const char *v, int allow_stage)
     if (!request("Write 0x%04X = %s", a, v)) return 0;
     nv = d && !d->ro ? normalise(d->type, v) : NULL;
     for (func = d && d->type == 13, i = 0; i < nstages; i++) if (stages[i].faddr == a) func = 1;
+    if (nv && func && !allow_stage) { /* a bulk write takes a function address and runs nothing */
+        free(nv);
+        answer(0, "0x%04X function, not run", a);
+        return 1;
+    }
     if (nv && func) {
         for (i = 0; i < nstages; i++) if (stages[i].faddr == a && stages[i].stage == atoi(nv)) st = i;
-        if (st < 0 || !allow_stage) { free(nv); nv = NULL; }
+        if (st < 0) { free(nv); nv = NULL; }
     }
     if (!nv) { answer(1, "0x%04X refused", a); return 0; }
     free(d->val);

@@ -238,7 +238,7 @@ Public Class FirmwareUpdateResult
                             result = Form1.getDownloadResult(.FileName)
                             ' Result -1 shows no image, 0 a cross and 1 a check.
                             If (result = -1) Then
-                                image_res = Nothing
+                                image_res = My.Resources.vuoto
                             ElseIf result = 0 Then
                                 image_res = My.Resources.x_ridimensionato_no_sfondo
                             ElseIf result = 1 Then

@@ -119,7 +119,7 @@ Partial Public Class Form1
             If mIniVar.Alive <> LastCommStatus Then
 
                 DeviceToolStripMenuItem.Enabled = mIniVar.Alive
-                If DeviceToolStripMenuItem.Enabled Then
+                If mIniVar.Alive Then
                     ReadDataMenuItem3.Enabled = Not mIniVar.UnknownDevice
                     WriteDataMenuItem8.Enabled = Not mIniVar.UnknownDevice
                     LoadDataToolStripMenuItem.Enabled = Not mIniVar.UnknownDevice
@@ -129,7 +129,7 @@ Partial Public Class Form1
                 End If
 
                 ToolStripMenuItem6.Enabled = mIniVar.Alive
-                If ToolStripMenuItem6.Enabled Then
+                If mIniVar.Alive Then
                     ToolStripViewInfo.Enabled = Not mIniVar.UnknownDevice
                     ToolStripViewComm.Enabled = Not mIniVar.UnknownDevice
                     ActiveAlarmsToolStripMenuItem.Enabled = Not mIniVar.UnknownDevice

@@ -13,6 +13,7 @@ Public Class TransmissionLogForm
     Private Sub TransmissionLogForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = ApplicationInfo.ProductName
         Me.Icon = ResourcesInfo.Icon
+        TextBox1.ContextMenu = Nothing ' Mono gives a text box its own menu, which would hide ContextMenuStrip1
         ResizeObjects()
     End Sub
 

@@ -23,7 +23,7 @@ Friend Module Starts
                                                    d.RadioWorkspace.Checked = FromWorkspace
                                                    d.OK_Button.PerformClick()
                                                End Sub)
-        If Not FromWorkspace Then Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick())
+        If Not FromWorkspace Then Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick(), Maybe:=True)
     End Sub
 
     Sub WaitAnswered(f As Form1, Optional Link As String = "Connected")

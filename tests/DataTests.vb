@@ -3,18 +3,6 @@
 ''' </summary>
 Public Class DataTests
 
-    ''' <summary>
-    ''' The sample device lacks 1008 and 1062 and refuses writes to 1009; this one has all three.
-    ''' </summary>
-    Friend Shared Sub CompleteDevice()
-        Dim lines = File.ReadAllLines(DeviceFile).ToList()
-        lines(lines.FindIndex(Function(l) l.StartsWith("1009;"))) = "1009;8;5.0"
-        lines.Insert(lines.FindIndex(Function(l) l.StartsWith("1007;")) + 1, "1008;8;50")
-        lines.Insert(lines.FindIndex(Function(l) l.StartsWith("1061;")) + 1, "1062;7;100")
-        File.WriteAllLines(DeviceFile, lines)
-        File.SetLastWriteTime(DeviceFile, Now.AddSeconds(2))
-    End Sub
-
     Friend Shared Function DeviceValue(Addr As UShort) As String
         Dim t As UShort, s As String = Space(256)
         ZalvoviaLib.ZALVOVIA_SetIniVar("Save Read Vars", "0")
@@ -59,7 +47,7 @@ Public Class DataTests
     <Fact>
     Public Sub DataSetupReadsTheDeviceOrLoadsTheWorkspaceFile()
         Ui.Run(Sub()
-                   Dim f As Form1 = StartProgram()
+                   Dim f As Form1 = StartProgram(Lacking:={"1008", "1062"})
                    Assert.True(Dialogs.SeenText("Transfer Errors: 2 variables could not be read"))
                    Assert.Equal("1800.0", TableValue(1002))
 
@@ -89,7 +77,7 @@ Public Class DataTests
     <Fact>
     Public Sub ReadFromDeviceRedrawsPanelAndTreeAndListsWhatFailed()
         Ui.Run(Sub()
-                   Dim f As Form1 = StartProgram()
+                   Dim f As Form1 = StartProgram(Lacking:={"1008", "1062"})
                    f.TreeView1.SelectedNode = f.TreeView1.Nodes.Find("2", True)(0)
                    Assert.Equal("5.0", PanelText(f, "2.5"))
                    Dim advanced As TreeNode = f.TreeView1.Nodes.Find("2-1", True)(0)
@@ -119,11 +107,12 @@ Public Class DataTests
     Public Sub WriteToDeviceWritesEveryWritableParameterOrReportsTheRefusal()
         Ui.Run(Sub()
                    Dim f As Form1 = StartProgram()
+                   SetDeviceLine("1009", "1009;8;5.0;r")
                    Dialogs.Click("write current Parameter Set", "Yes")
                    f.WriteDataMenuItem8.PerformClick()
                    Assert.True(Dialogs.SeenText("Error writing parameters to Device"))
 
-                   CompleteDevice()
+                   SetDeviceLine("1009", "1009;8;5.0")
                    ' After the function ran, its address is in the write list too; the write runs no stage.
                    Assert.Equal(1, ZalvoviaLib.ZALVOVIA_WriteValue(1200, 13, "1"))
                    Pump(Function() DeviceValue(1203) = "0.412", 5, "the function stage")
@@ -175,10 +164,13 @@ Public Class DataTests
     <Fact>
     Public Sub CompareWithCurrentDataKeepsTheTable()
         Ui.Run(Sub()
-                   Dim f As Form1 = StartProgram()
+                   Dim f As Form1 = StartProgram(Lacking:={"1008"})
                    f.WithCurrentDataSetToolStripMenuItem.PerformClick()
                    Assert.True(Dialogs.SeenText("Cannot complete read operation"))
-                   CompleteDevice()
+                   Dim lines = File.ReadAllLines(DeviceFile).ToList()
+                   lines.Insert(lines.FindIndex(Function(l) l.StartsWith("1007;")) + 1, "1008;8;50")
+                   File.WriteAllLines(DeviceFile, lines)
+                   File.SetLastWriteTime(DeviceFile, Now.AddSeconds(2))
                    f.WithCurrentDataSetToolStripMenuItem.PerformClick()
                    Assert.True(Dialogs.SeenText("No difference found"))
                    SetDeviceValue("1004", "7.5")
@@ -196,7 +188,6 @@ Public Class DataTests
                    Dim csv As String = Path.Combine(Root, "data.csv")
                    Dialogs.ChooseFile(csv)
                    f.SaveDataAsMenuItem4.PerformClick()
-                   CompleteDevice()
                    SetDeviceValue("1004", "7.5")
                    Dim seen = AnswerCompare()
                    Dialogs.ChooseFile(csv)
@@ -210,7 +201,6 @@ Public Class DataTests
     Public Sub CompareWithXmlDefaults()
         Ui.Run(Sub()
                    Dim f As Form1 = StartProgram()
-                   CompleteDevice()
                    Dim seen = AnswerCompare()
                    f.WithXMLDefaultsToolStripMenuItem.PerformClick()
                    Assert.Equal("Default/Device", seen(0))

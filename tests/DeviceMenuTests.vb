@@ -62,7 +62,7 @@ Public Class DeviceMenuTests
                    Fresh()
                    File.AppendAllText(IniFileName(), "LanguageID=Italiano" & vbLf)
                    Dialogs.Answer(Of DataDirectionDialog)(Sub(d) d.OK_Button.PerformClick())
-                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick())
+                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick(), Maybe:=True)
                    Dim f As Form1 = VbReel1.My.MyProject.Forms.Form1
                    f.Show()
                    SetField(f, "mAutoLoadFileName", "")
@@ -125,6 +125,7 @@ Public Class DeviceMenuTests
                    Assert.Equal(SystemColors.Window, temp.BackColor)
 
                    ' The device refuses writes to the deceleration time.
+                   SetDeviceLine("1009", "1009;8;5.0;r")
                    Dim decel As TextBox = Box(f, "2.6")
                    Type(decel, "10")
                    Saw("Cannot write value" & vbCr & vbCr & "at address 0x3F1")
@@ -177,17 +178,16 @@ Public Class DeviceMenuTests
                    ' Field weakening is shown in closed loop mode only; choosing it reloads the data.
                    Assert.Null(Box(f, "2.12"))
                    SetDeviceValue("1004", "7.5")
-                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick())
+                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick(), Maybe:=True)
                    CType(Box(f, "2.1"), ComboBox).SelectedIndex = 2
                    Assert.Equal("2", DeviceValue(1020))
-                   Saw("could not be read")
                    Pump(Function() Box(f, "2.12") IsNot Nothing, 5, "field weakening to be drawn")
                    Assert.Equal("7.5", Box(f, "2.5").Text)
                    Assert.Equal(SystemColors.WindowText, f.TreeView1.Nodes.Find("2-1", True)(0).ForeColor)
 
                    ' On the device the maximum speed drops to 1400: field weakening no longer applies.
                    SetDeviceValue("1002", "1400")
-                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick())
+                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick(), Maybe:=True)
                    Type(Box(f, "2.12"), "2000")
                    Saw("Cannot modify parameter value")
                    Assert.Null(Box(f, "2.12"))

@@ -68,25 +68,30 @@ End Module
 Public Class Dialogs
     Public Shared ReadOnly Seen As New List(Of String)
     Private Shared ReadOnly Handlers As New List(Of Func(Of Form, Boolean))
+    Private Shared ReadOnly MaybeHandlers As New HashSet(Of Func(Of Form, Boolean))
     Private Shared ReadOnly FirstSeen As New Dictionary(Of Form, Date)
     Private Shared Poll As Windows.Forms.Timer
 
     Public Shared Sub Reset()
         Handlers.Clear()
+        MaybeHandlers.Clear()
         Seen.Clear()
         FirstSeen.Clear()
     End Sub
 
     ''' <summary>
-    ''' Answers the next dialog of type T with Act.
+    ''' Answers the next dialog of type T with Act; a Maybe answer is for a dialog that may not come, and
+    ''' Pending does not count it.
     ''' </summary>
-    Public Shared Sub Answer(Of T As Form)(Act As Action(Of T))
+    Public Shared Sub Answer(Of T As Form)(Act As Action(Of T), Optional Maybe As Boolean = False)
         Start()
-        Handlers.Add(Function(f)
-                         If Not TypeOf f Is T Then Return False
-                         Act(CType(f, T))
-                         Return True
-                     End Function)
+        Dim h As Func(Of Form, Boolean) = Function(f)
+                                              If Not TypeOf f Is T Then Return False
+                                              Act(CType(f, T))
+                                              Return True
+                                          End Function
+        Handlers.Add(h)
+        If Maybe Then MaybeHandlers.Add(h)
     End Sub
 
     ''' <summary>
@@ -122,7 +127,7 @@ Public Class Dialogs
     End Sub
 
     Public Shared Function Pending() As Integer
-        Return Handlers.Count
+        Return Handlers.Where(Function(h) Not MaybeHandlers.Contains(h)).Count()
     End Function
 
     ''' <summary>
@@ -233,6 +238,18 @@ Public Module Sandbox
     End Sub
 
     ''' <summary>
+    ''' Replaces the simulated device's line of Addr in the [values] section, or removes it (Line
+    ''' Nothing); the stand-in re-reads the file. A removed line keeps its value in a running device.
+    ''' </summary>
+    Public Sub SetDeviceLine(Addr As String, Line As String)
+        Dim lines = File.ReadAllLines(DeviceFile).ToList()
+        Dim i = lines.FindIndex(Function(l) l.StartsWith(Addr & ";"))
+        If Line Is Nothing Then lines.RemoveAt(i) Else lines(i) = Line
+        File.WriteAllLines(DeviceFile, lines)
+        File.SetLastWriteTime(DeviceFile, Now.AddSeconds(2))
+    End Sub
+
+    ''' <summary>
     ''' Changes the simulated device's value at Addr (its line in the [values] section).
     ''' </summary>
     Public Sub SetDeviceValue(Addr As String, Value As String)
@@ -248,7 +265,7 @@ Public Module Sandbox
     ''' <summary>
     ''' The program's start: Form1 comes up, connects to the simulated device as the settings say
     ''' and, with data setup answered (read from the device), ends connected with the package's
-    ''' menus loaded.
+    ''' menus loaded. Lacking: addresses the device does not have (the read then lists them).
     ''' </summary>
     ''' <summary>
     ''' Sets a private field of a form, e.g. the workspace that the command line names (the test
@@ -258,10 +275,13 @@ Public Module Sandbox
         Target.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Target, Value)
     End Sub
 
-    Public Function StartProgram(Optional KnownDevice As Boolean = True, Optional AutoLoadFileName As String = "") As Form1
+    Public Function StartProgram(Optional KnownDevice As Boolean = True, Optional AutoLoadFileName As String = "", Optional Lacking() As String = Nothing) As Form1
         Fresh(KnownDevice)
+        For Each a As String In If(Lacking, {})
+            SetDeviceLine(a, Nothing)
+        Next
         Dialogs.Answer(Of DataDirectionDialog)(Sub(d) d.OK_Button.PerformClick())
-        Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick())
+        Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick(), Maybe:=True)
         Dim f As Form1 = VbReel1.My.MyProject.Forms.Form1
         f.Show()
         SetField(f, "mAutoLoadFileName", AutoLoadFileName)

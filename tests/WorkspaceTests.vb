@@ -112,7 +112,7 @@ Public Class WorkspaceTests
                                                               offered = d.RadioWorkspace.Enabled
                                                               d.OK_Button.PerformClick()
                                                           End Sub)
-                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick())
+                   Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick(), Maybe:=True)
                    f.NewToolStripMenuItem.PerformClick()
                    WaitAnswered(f)
                    Assert.False(offered)

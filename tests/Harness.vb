@@ -208,7 +208,8 @@ Public Module Sandbox
     ''' KnownDevice writes the sample device's identity as the last one used.
     ''' </summary>
     Public Sub Fresh(Optional KnownDevice As Boolean = True)
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        ' the last opened first and the main window last (a window's Closed handler may use it)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             f.Close()
         Next
         ZalvoviaLib.ZALVOVIA_Terminate()

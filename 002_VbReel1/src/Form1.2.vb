@@ -129,7 +129,7 @@ Partial Public Class Form1
                 End If
 
                 ToolStripMenuItem6.Enabled = mIniVar.Alive
-                If ToolStripMenuItem6.Enabled Then
+                If mIniVar.Alive Then
                     ToolStripViewInfo.Enabled = Not mIniVar.UnknownDevice
                     ToolStripViewComm.Enabled = Not mIniVar.UnknownDevice
                     ActiveAlarmsToolStripMenuItem.Enabled = Not mIniVar.UnknownDevice

@@ -154,7 +154,9 @@ Public Class GraphDataSetupDialog
         For Column = 1 To 4
             DataGridView1.Rows(SelRow - 1).Cells(Column).Value = SaveRow(Column)
         Next
-        ' Selection follows the moved data, so repeated clicks keep moving the same entry.
+        ' Selection follows the moved data, so repeated clicks keep moving the same entry (Mono keeps
+        ' the old row selected too unless it is cleared).
+        DataGridView1.ClearSelection()
         DataGridView1.Rows(SelRow - 1).Selected = True
     End Sub
 
@@ -171,6 +173,7 @@ Public Class GraphDataSetupDialog
         For Column = 1 To 4
             DataGridView1.Rows(SelRow + 1).Cells(Column).Value = SaveRow(Column)
         Next
+        DataGridView1.ClearSelection()
         DataGridView1.Rows(SelRow + 1).Selected = True
     End Sub
 

@@ -729,7 +729,7 @@ Public Class GraphicDataViewer
     Dim TrackFileName As String = ""
     Dim i As Integer
 
-      If (Chart1.Series(0).Points.Count = 0) Then
+      If (Chart1.Series.Count = 0 OrElse Chart1.Series(0).Points.Count = 0) Then
             ServiceFunctions.ErrorBox("No data to export")
             Exit Sub
         End If
@@ -1164,6 +1164,8 @@ Public Class GraphicDataViewer
 
         tr1 = New StreamReader(FileName)
         tw1 = New StreamWriter(CsvImportHeaderFile)
+        ' CrLf as in the current.dds that the import compares this header with (not Mono's Lf)
+        tw1.NewLine = vbCrLf
 
         binW = New BinaryWriter(System.IO.File.Open(CsvImporTraceFile, FileMode.Create))
 

@@ -1309,7 +1309,7 @@ int ZALVOVIA_SetDataFilePage(int start, int samples, int tracks)
     page_size = samples;
     page_tracks = tracks;
     tpath(path, sizeof path, "reeldm.dat");
-    if (tracks <= 0 || stat(path, &st)) return -1;
+    if (tracks <= 0 || stat(path, &st)) return 0; /* the caller makes it its scroll bar's Maximum */
     return (int)(st.st_size / (tracks * sizeof(float)));
 }
 

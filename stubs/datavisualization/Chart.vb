@@ -5,12 +5,9 @@ Imports System.Drawing.Drawing2D
 Namespace System.Windows.Forms.DataVisualization.Charting
 
     Public Enum ChartDashStyle
-        NotSet
-        Dash
-        DashDot
-        DashDotDot
-        Dot
-        Solid
+        NotSet = 0
+        Dot = 4
+        Solid = 5
     End Enum
 
     Public Enum ChartColorPalette
@@ -22,14 +19,12 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     End Enum
 
     Public Enum ChartValueType
-        Auto
-        [Double]
-        [Single]
+        Auto = 0
+        [Single] = 8
     End Enum
 
     Public Enum IntervalAutoMode
         FixedCount
-        VariableCount
     End Enum
 
     Public Enum ChartElementType
@@ -350,9 +345,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
     Public Class HitTestResult
         Public Property ChartElementType As ChartElementType = ChartElementType.Nothing
-        Public Property ChartArea As ChartArea
         Public Property Series As Series
-        Public Property PointIndex As Integer = -1
         Public Property [Object] As Object
     End Class
 
@@ -399,7 +392,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 Dim r As RectangleF = area.PlotRectangle()
                 If Not r.Contains(X, Y) Then Continue For
                 result.ChartElementType = ChartElementType.PlottingArea
-                result.ChartArea = area
                 For Each s As Series In area.Drawn().Reverse()
                     Dim near As Double = Math.Max(3, s.BorderWidth)
                     Dim pts As List(Of PointF) = s.Points.Select(Function(p) Pixel(area, p)).ToList()
@@ -410,7 +402,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                             If t >= 0.5 Then i = j
                             result.ChartElementType = ChartElementType.DataPoint
                             result.Series = s
-                            result.PointIndex = i
                             result.Object = s.Points(i)
                             Return result
                         End If
@@ -430,16 +421,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             t = If(dx = 0 AndAlso dy = 0, 0, ((X - A.X) * dx + (Y - A.Y) * dy) / (dx * dx + dy * dy))
             t = Math.Max(0, Math.Min(1, t))
             Return Math.Sqrt((A.X + t * dx - X) ^ 2 + (A.Y + t * dy - Y) ^ 2)
-        End Function
-
-        Private Shared Function Dash(Style As ChartDashStyle) As DashStyle
-            Select Case Style
-                Case ChartDashStyle.Dash : Return DashStyle.Dash
-                Case ChartDashStyle.DashDot : Return DashStyle.DashDot
-                Case ChartDashStyle.DashDotDot : Return DashStyle.DashDotDot
-                Case ChartDashStyle.Dot : Return DashStyle.Dot
-                Case Else : Return DashStyle.Solid
-            End Select
         End Function
 
         ''' <summary>
@@ -466,7 +447,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 area.AxisX.Range(minX, maxX)
                 area.AxisY.Range(minY, maxY)
                 For Each a As Axis In {area.AxisX, area.AxisY}
-                    Using pen As New Pen(a.MajorGrid.LineColor) With {.DashStyle = Dash(a.MajorGrid.LineDashStyle)}, brush As New SolidBrush(ForeColor)
+                    Using pen As New Pen(a.MajorGrid.LineColor) With {.DashStyle = If(a.MajorGrid.LineDashStyle = ChartDashStyle.Dot, DashStyle.Dot, DashStyle.Solid)}, brush As New SolidBrush(ForeColor)
                         For Each v As Double In Ticks(a)
                             Dim px As Single = CSng(a.ValueToPixelPosition(v))
                             Dim text As String = v.ToString(a.LabelStyle.Format)

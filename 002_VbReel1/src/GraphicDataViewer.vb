@@ -149,7 +149,8 @@ Public Class GraphicDataViewer
     'Workaround Time Label Location
     LblSec.Left = Me.Width - 160 - 40
     LblSec.Top = Me.Height - 113 - 16 + 40
-    ' Mono scales the controls for its font after Resize sized the chart, over the track buttons
+    ' Mono scales the controls to its font after Resize sized the chart, which then covers the track
+    ' buttons: size it again
     GraphicDataViewer_Resize(Me, EventArgs.Empty)
 
 

@@ -149,6 +149,9 @@ Public Class GraphicDataViewer
     'Workaround Time Label Location
     LblSec.Left = Me.Width - 160 - 40
     LblSec.Top = Me.Height - 113 - 16 + 40
+    ' Mono scales the controls to its font after Resize sized the chart, which then covers the track
+    ' buttons: size it again
+    GraphicDataViewer_Resize(Me, EventArgs.Empty)
 
 
     mMinY = -200
@@ -729,7 +732,7 @@ Public Class GraphicDataViewer
     Dim TrackFileName As String = ""
     Dim i As Integer
 
-      If (Chart1.Series(0).Points.Count = 0) Then
+      If (Chart1.Series.Count = 0 OrElse Chart1.Series(0).Points.Count = 0) Then
             ServiceFunctions.ErrorBox("No data to export")
             Exit Sub
         End If
@@ -1164,6 +1167,8 @@ Public Class GraphicDataViewer
 
         tr1 = New StreamReader(FileName)
         tw1 = New StreamWriter(CsvImportHeaderFile)
+        ' CrLf as in the current.dds that the import compares this header with (not Mono's Lf)
+        tw1.NewLine = vbCrLf
 
         binW = New BinaryWriter(System.IO.File.Open(CsvImporTraceFile, FileMode.Create))
 

@@ -166,6 +166,9 @@ Public Class Dialogs
         Busy = True
         Try
             For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                ' Left to the finalizer, Mono's Form detaches from an owner that may be disposed by
+                ' then (a former main window), which fails and ends the process.
+                GC.SuppressFinalize(f)
                 If Not f.Visible OrElse Not f.Modal OrElse f.IsDisposed Then Continue For
                 Dim handled As Boolean = False
                 For Each h In Handlers.ToList()

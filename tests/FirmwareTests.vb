@@ -5,16 +5,14 @@ Public Class FirmwareTests
     Const Sending As String = "Sending File to Device...: "
 
     ''' <summary>
-    ''' A click on the tick of Row. Row -1 is the column header's text, for which Windows raises
-    ''' CellContentClick with row -1 and Mono raises nothing: that event is raised here.
+    ''' A click on the tick of Row; Row -1 is the column header.
     ''' </summary>
     Private Shared Sub ClickTick(d As FirmwareUpdateDialog, Row As Integer)
-        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, e As New DataGridViewCellEventArgs(5, Row)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         If Row >= 0 Then
-            GetType(DataGridView).GetMethod("OnCellContentClick", flags).Invoke(d.DataGridView1, {e})
+            GetType(DataGridView).GetMethod("OnCellContentClick", flags).Invoke(d.DataGridView1, {New DataGridViewCellEventArgs(5, Row)})
         Else
-            Dim key As Object = GetType(DataGridView).GetField("CellContentClickEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
-            CType(CType(GetType(ComponentModel.Component).GetProperty("Events", flags).GetValue(d.DataGridView1), ComponentModel.EventHandlerList)(key), DataGridViewCellEventHandler)(d.DataGridView1, e)
+            GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", flags).Invoke(d.DataGridView1, {New DataGridViewCellMouseEventArgs(5, -1, 10, 10, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))})
         End If
     End Sub
 

@@ -376,9 +376,10 @@ Public Class FirmwareUpdateDialog
         If e.ColumnIndex = checkColumn Then   'only handle it for DataGridViewChckBoxColumn
             Dim cell As DataGridViewCell
             Dim rowIndex = e.RowIndex
-            ' A row index below zero is a click on the column header, which inverts every tick.
+            ' A row index below zero is a click on the column header, which inverts every tick in
+            ' DataGridView1_ColumnHeaderMouseClick (Mono raises only that event for the header).
             If rowIndex < 0 Then
-                SelectItems(2)
+                Return
             Else
                 cell = DataGridView1.Rows(rowIndex).Cells(checkColumn)
                 ' Rows are created read-only from RowTemplate, so the check box does not toggle by
@@ -387,6 +388,9 @@ Public Class FirmwareUpdateDialog
                 mFileArray(rowIndex).Checked = CBool(cell.Value)
             End If
         End If
+    End Sub
+    Private Sub DataGridView1_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView1.ColumnHeaderMouseClick
+        If e.ColumnIndex = checkColumn Then SelectItems(2)
     End Sub
     Private Sub ButtonSelectAll_Click(sender As Object, e As EventArgs) Handles ButtonSelectAll.Click
         SelectItems(1)

@@ -614,18 +614,7 @@ OffLineSkip:
         Dlg.ShowDialog()
         Select Case Dlg.DataSetupType
             Case DataDirectionDialog.InitialDataSetup.FROM_DEVICE_READ
-                Dim Dlg2 As New DataTransferDialog
-                Dlg2.SetReadVars()
-                Dlg2.ShowDialog()
-                If Dlg2.DialogResult = DialogResult.OK Then
-                    ' The transfer error list is shown only when the read dialog reports OK.
-                    If ZALVOVIA_GetTransferErrorCount() > 0 Then
-                        Dim Dlg1 As New TransferErrorDialog
-                        Dlg1.ShowDialog()
-                    End If
-                Else
-                    ErrorBox("Cannot read Device Data")
-                End If
+                UpdateDeviceData()
             Case DataDirectionDialog.InitialDataSetup.FROM_WORKSPACE_FILE
                 If Len(mIniVar.ProjectFileName) > 0 Then
                     LoadDeviceWorkspaceFile(mIniVar.ProjectFileName, 1)

@@ -251,7 +251,7 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Reads every variable from the device into the variable table and lists those the device
-    ''' could not give.
+    ''' could not give (shown only when the read dialog reports OK); data setup reads the same way.
     ''' </summary>
     Public Sub UpdateDeviceData()
         Dim Dlg As New DataTransferDialog

@@ -19,6 +19,7 @@ Public Class AlarmTests
                    f.ActiveAlarmsToolStripMenuItem.PerformClick()
                    Assert.Equal(3, f.TabControl1.SelectedIndex)
                    Dim g As DataGridView = f.DataGridViewA0
+                   AssertInsideItsPage(g)
                    Assert.Equal({"105;Active;Alarm;F05 Fieldbus timeout;2024-05-14 09:12:40;;",
                                  "201;Active;Warning;W01 Heatsink temperature high;2024-05-14 10:03:05;2024-05-14 10:05:00;"}, DataTests.Rows(g))
                    Assert.Equal({60, 100, 60, 220, 140, 140, 140}, g.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Width).ToArray())
@@ -40,6 +41,11 @@ Public Class AlarmTests
                    g.Rows(0).Selected = True
                    f.AckAlarm0.PerformClick()
                    Assert.True(Dialogs.SeenText("Cannot acknowledge Alarm 105"))
+
+                   ' With no row selected Acknowledge does nothing.
+                   g.ClearSelection()
+                   f.AckAlarm0.PerformClick()
+                   Assert.Equal(3, g.Rows.Count)
                    Assert.DoesNotContain(Dialogs.Seen, Function(s) s.StartsWith("EXCEPTION"))
                End Sub)
     End Sub
@@ -50,6 +56,7 @@ Public Class AlarmTests
                    Dim f As Form1 = StartProgram()
                    f.AlarmHistoryToolStripMenuItem.PerformClick()
                    Assert.Equal(4, f.TabControl1.SelectedIndex)
+                   AssertInsideItsPage(f.DataGridViewA1)
                    Assert.Equal("101;Cleared;Alarm;F01 Overcurrent;2024-05-10 14:22:10;2024-05-10 14:25:31;2024-05-10 14:25:31", DataTests.Rows(f.DataGridViewA1)(0))
                    Assert.Equal(3, f.DataGridViewA1.Rows.Count)
 

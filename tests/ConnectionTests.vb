@@ -31,6 +31,11 @@ Friend Module Starts
         Wait(0.7) ' the menus follow every 5th tick
     End Sub
 
+    ' Every row and column of a grid can be reached: it lies inside its tab page, scroll bars included.
+    Sub AssertInsideItsPage(Grid As DataGridView)
+        Assert.True(Grid.Parent.ClientRectangle.Contains(Grid.Bounds), Grid.Name & " " & Grid.Bounds.ToString() & " in " & Grid.Parent.ClientRectangle.ToString())
+    End Sub
+
     Function TableValue(Addr As UShort) As String
         Dim t As UShort, s As String = Space(256)
         ZalvoviaLib.ZALVOVIA_GetVarValue(Addr, t, s)
@@ -155,6 +160,7 @@ Public Class ConnectionTests
         Ui.Run(Sub()
                    Dim f As Form1 = StartProgram()
                    f.ToolStripViewInfo.PerformClick()
+                   AssertInsideItsPage(f.DataGridView1)
                    Dim csv As String = Path.Combine(Root, "info.csv")
                    Dialogs.ChooseFile(csv)
                    f.Button1.PerformClick()

@@ -142,11 +142,13 @@ Public Class DataTests
                    Assert.Equal(csv, mIniVar.DataFileName)
 
                    File.WriteAllLines(csv, lines.Select(Function(l) l.Replace(";5.0;R/W", ";7.5;R/W").Replace("240117", "999")))
+                   DeviceMenuTests.ShowMenu(f, "2")
                    Dialogs.ChooseFile(csv)
                    Assert.True(f.LoadDataToolStripMenuItem.Available)
                    f.LoadDataToolStripMenuItem.PerformClick()
                    Assert.True(Dialogs.SeenText(lines.Count(Function(l) l.EndsWith("R/W")) & " Variables loaded from file"))
                    Assert.Equal("7.5", TableValue(1004))
+                   Assert.Equal("7.5", DeviceMenuTests.Box(f, "2.5").Text)
                    Assert.Equal("240117", TableValue(1011))
                    Pump(Function() f.ToolStripModStatus1.Text = "Modified", 3, "the Modified mark")
 

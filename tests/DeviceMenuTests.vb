@@ -9,13 +9,13 @@ Public Class DeviceMenuTests
         Return ZalvoviaLib.Trim0(s)
     End Function
 
-    Private Shared Sub ShowMenu(f As Form1, Number As String)
+    Friend Shared Sub ShowMenu(f As Form1, Number As String)
         f.TreeView1.SelectedNode = f.TreeView1.Nodes.Find(Number, True)(0)
     End Sub
 
     ' The panel's control (EBox, or BBox for a button) of the parameter with that menu number, found
     ' through its label; Nothing when the parameter is not drawn.
-    Private Shared Function Box(f As Form1, Number As String, Optional Kind As String = "EBox") As Control
+    Friend Shared Function Box(f As Form1, Number As String, Optional Kind As String = "EBox") As Control
         Dim l As Label = f.TabPage3.Controls.OfType(Of Label)().FirstOrDefault(Function(c) c.Name.StartsWith("LBox") AndAlso c.Text.StartsWith(Number & " "))
         Return If(l Is Nothing, Nothing, f.TabPage3.Controls(Kind & l.Tag))
     End Function

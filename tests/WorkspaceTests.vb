@@ -106,7 +106,17 @@ Public Class WorkspaceTests
                    SavedWorkspace()
                    Dim f As Form1 = VbReel1.My.MyProject.Forms.Form1
                    Edit("1.0")
-                   AnswerSettings()
+                   ' A wrong address keeps the dialog open for another try.
+                   Dim afterFailure As DialogResult = DialogResult.OK
+                   Dialogs.Answer(Of CommSettingsDialog)(Sub(d)
+                                                             d.cboPort.SelectedItem = "COM1"
+                                                             d.txtAddress.Text = "5"
+                                                             Pump(Function() d.OK_Button.Enabled, 5, "OK enabled")
+                                                             d.OK_Button.PerformClick()
+                                                             afterFailure = d.DialogResult
+                                                             d.txtAddress.Text = "247"
+                                                             d.OK_Button.PerformClick()
+                                                         End Sub)
                    Dim offered As Boolean = True
                    Dialogs.Answer(Of DataDirectionDialog)(Sub(d)
                                                               offered = d.RadioWorkspace.Enabled
@@ -115,6 +125,7 @@ Public Class WorkspaceTests
                    Dialogs.Answer(Of TransferErrorDialog)(Sub(d) d.Close_Button.PerformClick(), Maybe:=True)
                    f.NewToolStripMenuItem.PerformClick()
                    WaitAnswered(f)
+                   Assert.Equal(DialogResult.None, afterFailure)
                    Assert.False(offered)
                    Assert.Equal("", mIniVar.ProjectFileName)
                    Assert.Equal("1500.0", TableValue(Setpoint))

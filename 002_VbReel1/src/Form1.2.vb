@@ -484,6 +484,7 @@ Partial Public Class Form1
             Dim FileName As String = MyOpenFileDialog.FileName
             If LoadDeviceDataFromFile(FileName, nVars) Then
                 AutoCloseDialog.MsgBoxEx(nVars & " Variables loaded from file" & vbCr & FileName, MsgBoxStyle.Information, "Load Device Data", 3)
+                RedrawEditablePanel()
                 UpdateMenuTreeVisibility()
             ElseIf nVars < 0 Then
                 ErrorBox2("Device Name mismatch in file", FileName)

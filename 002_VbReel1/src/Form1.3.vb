@@ -218,7 +218,7 @@ Partial Public Class Form1
         Dim lRefreshFlag As Boolean = False
 
         With DataGridViewA0
-            If .Rows.Count > 0 Then
+            If .SelectedRows.Count > 0 Then
                 ' The alarm id is taken from column 0 of the first selected row.
                 nAlmId = Convert.ToUInt16(.SelectedRows(0).Cells(0).Value)
                 If ZALVOVIA_AcknowledgePendingAlarm(nAlmId) = 0 Then

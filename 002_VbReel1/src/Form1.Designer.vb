@@ -576,7 +576,7 @@ Partial Class Form1
         Me.DataGridView1.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.DataGridView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridView1.ShowEditingIcon = False
-        Me.DataGridView1.Size = New System.Drawing.Size(546, 194)
+        Me.DataGridView1.Size = New System.Drawing.Size(520, 112)
         Me.DataGridView1.TabIndex = 2
         '
         'ID
@@ -756,7 +756,7 @@ Partial Class Form1
         Me.DataGridViewA0.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.DataGridViewA0.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridViewA0.ShowEditingIcon = False
-        Me.DataGridViewA0.Size = New System.Drawing.Size(547, 201)
+        Me.DataGridViewA0.Size = New System.Drawing.Size(520, 115)
         Me.DataGridViewA0.TabIndex = 2
         '
         'DataGridViewTextBoxColumn1
@@ -852,7 +852,7 @@ Partial Class Form1
         Me.DataGridViewA1.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.DataGridViewA1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridViewA1.ShowEditingIcon = False
-        Me.DataGridViewA1.Size = New System.Drawing.Size(543, 205)
+        Me.DataGridViewA1.Size = New System.Drawing.Size(520, 116)
         Me.DataGridViewA1.TabIndex = 3
         '
         'Column1

@@ -43,14 +43,15 @@ Public Class TransmissionLogForm
             If Len(TextBox1.Text) = 0 Then
                 TextBox1.Text = Trim0(s)
             Else
-                TextBox1.Text += Environment.NewLine & Trim0(s)
-            End If
-            If TextBox1.Lines.Count > 1000 Then    'Max 1000 lines
-                ' Drops the oldest line and its CR LF, so the box stays at 1000 lines. For "ab" CR
-                ' LF "cd", InStr gives 3, plus 1 is 4, and 6 - 4 keeps the last 2 chars, "cd".
-                TextBox1.Text = Microsoft.VisualBasic.Right(TextBox1.Text, Len(TextBox1.Text) - (InStr(TextBox1.Text, Environment.NewLine) + 1))
+                TextBox1.AppendText(Environment.NewLine & Trim0(s))
             End If
         Loop
+        If TextBox1.Lines.Count > 1000 Then    'Max 1000 lines
+            ' Drops the oldest lines and their CR LFs in one edit, so the box keeps the newest 1000
+            ' lines: setting the whole Text again makes Mono lay out every line.
+            TextBox1.Select(0, TextBox1.Lines.Take(TextBox1.Lines.Count - 1000).Sum(Function(l) Len(l) + Len(Environment.NewLine)))
+            TextBox1.SelectedText = ""
+        End If
 
         If okText Then
             ' Puts the caret at the start of the newest line so ScrollToCaret brings it into view.

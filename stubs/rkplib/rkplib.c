@@ -197,7 +197,7 @@ static void fmt_time(time_t t, char *buf, size_t n)
 
 /* ---------------------------------------------------------------- transmission log */
 
-#define LOGMAX 4000
+#define LOGMAX 256 /* lines waiting for ZALVOVIA_GetLogData; the oldest go first */
 static char *logq[LOGMAX];
 static int loghead, logcount;
 static int is_open, c_baud, c_addr;
@@ -811,17 +811,13 @@ int ZALVOVIA_SetVarValue(unsigned short addr, unsigned short type, char *value, 
 }
 
 static int supervised(int a);
+static void sup_cycle(void);
 static double sup_time[65536];
 
 int ZALVOVIA_GetVarValue(unsigned short addr, unsigned short *type, char *buf)
 {
     enter();
-    if (supervised(addr) && answers() && mono_ms() - sup_time[addr] >= 250) {
-        int t;
-        const char *v;
-        sup_time[addr] = mono_ms();
-        if ((v = dev_read(addr, &t))) tbl_set(addr, t, v);
-    }
+    if (supervised(addr) && answers() && mono_ms() - sup_time[addr] >= 250) sup_cycle();
     if (!tbl[addr]) return 0;
     if (type) *type = tbl[addr]->type;
     return out(buf, tbl[addr]->val);
@@ -1220,6 +1216,25 @@ static int supervised(int a)
     for (i = 0; i < nregs; i++)
         for (k = 0; k < regs[i].n; k++) if (regs[i].a[k] == a) return 1;
     return 0;
+}
+
+/* one supervision cycle: every supervised address read in one request and one answer frame */
+static void sup_cycle(void)
+{
+    static unsigned short a[2048];
+    int n = 0, i, k, bad = 0;
+    double now = mono_ms();
+    const char *v;
+    for (i = 0; sup_started && i < nsup; i++) a[n++] = sup[i];
+    for (i = 0; i < nregs; i++)
+        for (k = 0; k < regs[i].n && n < 2048; k++) a[n++] = regs[i].a[k];
+    if (!request("Read supervision data, %d addresses", n)) return;
+    for (i = 0; i < n; i++) {
+        sup_time[a[i]] = now;
+        if ((v = dev_text(a[i], now))) tbl_set(a[i], dev[a[i]]->type, v); else bad++;
+    }
+    if (bad) answer(1, "%d values, %d unknown addresses", n - bad, bad);
+    else answer(0, "%d values", n);
 }
 
 int ZALVOVIA_ReadSupervisionData(char *list)

@@ -47,7 +47,7 @@ Public Class TransmissionLogForm
             End If
         Loop
         If TextBox1.Lines.Count > 1000 Then    'Max 1000 lines
-            ' Drops the oldest lines and their CR LFs in one edit, so the box keeps the newest 1000
+            ' Drops the oldest lines and their line breaks in one edit, so the box keeps the newest 1000
             ' lines: setting the whole Text again makes Mono lay out every line.
             TextBox1.Select(0, TextBox1.Lines.Take(TextBox1.Lines.Count - 1000).Sum(Function(l) Len(l) + Len(Environment.NewLine)))
             TextBox1.SelectedText = ""

@@ -220,6 +220,10 @@ Public Module Sandbox
         For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             f.Close()
         Next
+        ' Mono's finalizer thread deletes fonts through libgdiplus and fontconfig, which can fail beside
+        ' the UI thread's own font calls: the closed windows' fonts are finalized here, while it waits.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         ZalvoviaLib.ZALVOVIA_Terminate()
         Root = Path.Combine(Path.GetTempPath(), "vbreel-tests", Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(Root)

@@ -42,6 +42,12 @@ Public Class SynopticTests
                    dlg.SpeedReferenceTxt.Text = "40"
                    PressKey(dlg.SpeedReferenceTxt, Keys.Enter)
                    Pump(Function() ZalvoviaLib.ConvertToDouble(DeviceValue(1121)) = 600, 5, "the speed reference on the device")
+                   ' Text that is no number is refused with Enter: the box shows the bar's value again.
+                   dlg.SpeedReferenceTxt.Text = "4O"
+                   PressKey(dlg.SpeedReferenceTxt, Keys.Enter)
+                   dlg.TorqueReferenceTxt.Text = "abc"
+                   PressKey(dlg.TorqueReferenceTxt, Keys.Enter)
+                   Assert.Equal({"40", CStr(dlg.TorqueReferenceBar.Value)}, {dlg.SpeedReferenceTxt.Text, dlg.TorqueReferenceTxt.Text})
 
                    SetDeviceValue("1110", "1")
                    SetDeviceValue("1111", "3")

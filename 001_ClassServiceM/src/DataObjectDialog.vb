@@ -104,8 +104,9 @@ Public Class DataObjectDialog
     Private Sub DataObjectDialog_unLoad(sender As Object, e As EventArgs) Handles MyBase.Closing
         If formInizialized Then
 
-            ' Stopped first so that no refresh tick can write the operator's values after the
-            ' resets below.
+            ' Both stopped first so that no retry or refresh tick can write the operator's values
+            ' after the resets below.
+            Timer2.Enabled = False
             Timer3.Enabled = False
 
             ' Finalize form
@@ -180,12 +181,13 @@ Public Class DataObjectDialog
 
     ' Speed Reference Textbox change Event
     Private Sub speedReferenceTxt_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SpeedReferenceTxt.KeyDown
-        Dim Newvalue As Integer = 0
+        Dim Newvalue As Double = 0
 
         If e.KeyCode = Keys.Enter Then
             If (SpeedReferenceTxt.Text <> "") Then
-                ' Implicit conversion, so non-numeric text throws InvalidCastException here.
-                ' Numbers outside the bar range are clamped to Minimum or Maximum below.
+                ' Non-numeric text is refused: the box shows the bar's value again, which is
+                ' committed. Numbers outside the bar range are clamped to Minimum or Maximum below.
+                If Not IsNumeric(SpeedReferenceTxt.Text) Then SpeedReferenceTxt.Text = SpeedReferenceBar.Value
                 Newvalue = SpeedReferenceTxt.Text
                 If (Newvalue > SpeedReferenceBar.Maximum) Then
                     SpeedReferenceBar.Value = SpeedReferenceBar.Maximum
@@ -343,10 +345,11 @@ Public Class DataObjectDialog
 
     ' Torque Reference Textbox change Event
     Private Sub TorqueReferenceTxt_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TorqueReferenceTxt.KeyDown
-        Dim Newvalue As Integer = 0
+        Dim Newvalue As Double = 0
 
         If e.KeyCode = Keys.Enter Then
             If (TorqueReferenceTxt.Text <> "") Then
+                If Not IsNumeric(TorqueReferenceTxt.Text) Then TorqueReferenceTxt.Text = TorqueReferenceBar.Value
                 Newvalue = TorqueReferenceTxt.Text
                 If (Newvalue > TorqueReferenceBar.Maximum) Then
                     TorqueReferenceBar.Value = TorqueReferenceBar.Maximum
@@ -436,7 +439,7 @@ Public Class DataObjectDialog
         ' ******************* Read Torque Reference from device *******************
         ZALVOVIA_GetVarValue(id, type, sData)
         row("Value") = Trim0(sData)
-        Value = StringToDouble(row("Value"), 1)
+        Value = StringToDouble(row("Value"), 2)
         If TorqueReferenceBar.Enabled AndAlso TorqueReferenceTxt.Enabled Then
             Try
                 newTorqueReferenceBarValue = Math.Round((Value - MinValue) * 100.0 / (MaxValue - MinValue))

@@ -237,6 +237,7 @@ Module DeviceXml
       End While
       reader.Close()
     Catch ex As Exception
+      If reader IsNot Nothing Then reader.Close()
       MsgBox("Unexpected Exception" & vbCr & vbCr & ex.Message, MsgBoxStyle.Critical, "Error")
       ReadSynopticDefinitionFile = False
       Exit Function

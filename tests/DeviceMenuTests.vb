@@ -258,6 +258,7 @@ Public Class DeviceMenuTests
                    Assert.Equal({"F1200  Motor autotune: 1/2 50.0|Static", "F1200  Motor autotune: 1/2 0.412",
                                  "F1200  Motor autotune: 2/2 No", "F1200  Motor autotune: 2/2 3.85"}, Shown)
                    Assert.Equal({"80", "1"}, {DeviceValue(1201), DeviceValue(1205)})
+                   Assert.Equal(DialogResult.OK, Fd.DialogResult)
 
                    ' The device refuses the test current: the function stops before the stage runs.
                    File.WriteAllLines(DeviceFile, File.ReadAllLines(DeviceFile).Select(Function(l) If(l.StartsWith("1201;"), "1201;8;50.0;r", l)))
@@ -269,6 +270,17 @@ Public Class DeviceMenuTests
                    CType(Box(f, "4.4", "BBox"), Button).PerformClick()
                    Saw("Cannot write value")
                    Assert.Equal("2", DeviceValue(1200))
+                   Assert.Equal(DialogResult.Cancel, Fd.DialogResult)
+
+                   ' The device refuses the stage: the dialog shows why, and its Close button closes it.
+                   SetDeviceLine("1201", "1201;8;50.0")
+                   SetDeviceLine("1200", "1200;13;2;r")
+                   Fd = Nothing
+                   Dialogs.Answer(Of FunctionDialog)(Sub(d) Fd = d)
+                   Script([Step](Function() Boxes().Length = 2),
+                          Function() Dialogs.Text(Fd).Contains("Cannot Write Function Stage") AndAlso Fd.OK_Button.Enabled AndAlso Fd.OK_Button.Text = "Close" AndAlso Click(Fd.OK_Button))
+                   CType(Box(f, "4.4", "BBox"), Button).PerformClick()
+                   Assert.Equal(DialogResult.Cancel, Fd.DialogResult)
 
                    ' Without a connection nothing opens.
                    f.TabControl1.SelectedIndex = 1

@@ -131,6 +131,30 @@ Public Class FirmwareTests
             Assert.Equal("uC1=check uC2= IO=cross", result)
             Assert.Single(Dialogs.Seen.Where(Function(s) s.StartsWith("File Transfer Delay"))) ' none after the failed file
             NoFault()
+
+            ' a newer package without the device config, preselected and chosen again after the old
+            ' one: no file listed, neither the last package's nor after an exception
+            Dim dir As String = Path.Combine(Root, "Devices", "SampleDrive"), counts As New List(Of Integer)
+            Directory.CreateDirectory(dir)
+            File.Copy(Path.Combine(mIniVar.ConfigDir, "SampleDrive", "SampleDrive-1.0.zip"), Path.Combine(dir, "SampleDrive-1.0.zip"))
+            Using zip = IO.Compression.ZipFile.Open(Path.Combine(dir, "SampleDrive-1.1.zip"), IO.Compression.ZipArchiveMode.Create)
+                zip.CreateEntry("sdrive_uc1_v6.hex")
+            End Using
+            mIniVar.ConfigDir = Path.Combine(Root, "Devices")
+            Dialogs.Seen.Clear()
+            Dialogs.Answer(Of FirmwareUpdateDialog)(
+                Sub(d) d.BeginInvoke(New Action(Sub()
+                                                    counts.Add(d.DataGridView1.Rows.Count)
+                                                    d.ComboBox1.SelectedItem = "SampleDrive-1.0.zip"
+                                                    counts.Add(d.DataGridView1.Rows.Count)
+                                                    d.ComboBox1.SelectedItem = "SampleDrive-1.1.zip"
+                                                    counts.Add(d.DataGridView1.Rows.Count)
+                                                    d.Cancel_Button.PerformClick()
+                                                End Sub)))
+            f.UpdateFirmwareToolStripMenuItem.PerformClick()
+            Assert.Equal({0, 3, 0}, counts)
+            Assert.Equal(2, Dialogs.Seen.Where(Function(s) s.Contains("Unable to identify connected modules")).Count())
+            NoFault()
         End Sub)
     End Sub
 

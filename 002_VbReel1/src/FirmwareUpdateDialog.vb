@@ -115,94 +115,97 @@ Public Class FirmwareUpdateDialog
         Dim moduleMask As Integer
         tempFileNum = 0
         moduleMask = 0
-        While xmlreader.Read
-            Select Case xmlreader.NodeType
-                Case XmlNodeType.Element
-                    Select Case xmlreader.Name
-                        Case "DeviceModule"
-                            moduleTypeName = xmlreader.GetAttribute("typename")
-                            MyTryParseUInt32(xmlreader.GetAttribute("moduleMask"), moduleMask)
-                        Case "File"
-                            ' File elements beyond the 64 slots of tempFileArray are ignored.
-                            If (tempFileNum < 64) Then
-                                tempFileArray(tempFileNum) = New FIRMWARE_FILE_ENTRY()
-                                With tempFileArray(tempFileNum)
-                                    mapEntryCount = 0
-                                    .FileName = xmlreader.GetAttribute("name")
-                                    .FileNumber = CInt(xmlreader.GetAttribute("fileNumber"))
-                                    .Protocol = xmlreader.GetAttribute("protocol")
-                                    .FileVersion = xmlreader.GetAttribute("version")
-                                    .FileFilter = xmlreader.GetAttribute("fileFilter")
-                                    ' Keeps the text after the first "*", for example "*.hex"
-                                    ' becomes ".hex". A filter without "*" is kept as it is.
-                                    Dim j As Integer = InStr(.FileFilter, "*")
-                                    If j > 0 Then
-                                        .FileFilter = Mid(.FileFilter, j + 1)
-                                    End If
-                                    .FileType = xmlreader.GetAttribute("fileType")
-                                    .ModuleType = moduleTypeName
-                                    .ModuleBitMask = CType(moduleMask, UInt32)
-                                    If Len(.FileType) > 0 Then
-                                        ' A File without a file type is not counted, so the next
-                                        ' File element overwrites its slot.
-                                        tempFileNum += 1 ' Save only files with a file type designated
-                                    End If
-                                End With
-                            End If
-                        Case "DeviceTableParameter"
-                            Select Case xmlreader.GetAttribute("type")
-                                Case "DeviceFileVersion"  'the mapped version
-                                    ' These parameters apply to the last saved File entry, so they
-                                    ' must follow a File element that has a file type; with no
-                                    ' saved entry, tempFileNum - 1 is -1.
-                                    With tempFileArray(tempFileNum - 1)
-                                        MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devVerID)
-                                        Dim devVerType = DeviceXml.XlatType(xmlreader.GetAttribute("dataType"))
-                                        .DeviceVersion = "---"
-                                        devVer = Space$(256)
-                                        ' The buffer is used only when the read returns 1;
-                                        ' otherwise the version stays "---".
-                                        If ZalvoviaLib.ZALVOVIA_ReadValue(devVerID, 0, devVer) = 1 Then .DeviceVersion = ZalvoviaLib.Trim0(devVer)
-                                    End With
-                                Case "DeviceFileMapping"
-                                    With tempFileArray(tempFileNum - 1)
-                                        MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devContentMapID)
-                                        Dim devContentType = DeviceXml.XlatType(xmlreader.GetAttribute("dataType"))
-                                        .MappingId = "---"
-                                        devContent = Space$(256)
-                                        If ZalvoviaLib.ZALVOVIA_ReadValue(devContentMapID, 0, devContent) = 1 Then
-                                            mapId = ZalvoviaLib.Trim0(devContent)
-                                            ' Only these data types set the mapping id; any other
-                                            ' type leaves "---".
-                                            Select Case devContentType
-                                                Case XmlVars.STRING : .MappingId = mapId
-                                                Case XmlVars.UINT8 : .MappingId = ServiceFunctions.TrimDecimalPoint(mapId)
-                                                Case XmlVars.INT8, XmlVars.INT16 : .MappingId = mapId
-                                            End Select
+        Try
+            While xmlreader.Read
+                Select Case xmlreader.NodeType
+                    Case XmlNodeType.Element
+                        Select Case xmlreader.Name
+                            Case "DeviceModule"
+                                moduleTypeName = xmlreader.GetAttribute("typename")
+                                MyTryParseUInt32(xmlreader.GetAttribute("moduleMask"), moduleMask)
+                            Case "File"
+                                ' File elements beyond the 64 slots of tempFileArray are ignored.
+                                If (tempFileNum < 64) Then
+                                    tempFileArray(tempFileNum) = New FIRMWARE_FILE_ENTRY()
+                                    With tempFileArray(tempFileNum)
+                                        mapEntryCount = 0
+                                        .FileName = xmlreader.GetAttribute("name")
+                                        .FileNumber = CInt(xmlreader.GetAttribute("fileNumber"))
+                                        .Protocol = xmlreader.GetAttribute("protocol")
+                                        .FileVersion = xmlreader.GetAttribute("version")
+                                        .FileFilter = xmlreader.GetAttribute("fileFilter")
+                                        ' Keeps the text after the first "*", for example "*.hex"
+                                        ' becomes ".hex". A filter without "*" is kept as it is.
+                                        Dim j As Integer = InStr(.FileFilter, "*")
+                                        If j > 0 Then
+                                            .FileFilter = Mid(.FileFilter, j + 1)
+                                        End If
+                                        .FileType = xmlreader.GetAttribute("fileType")
+                                        .ModuleType = moduleTypeName
+                                        .ModuleBitMask = CType(moduleMask, UInt32)
+                                        If Len(.FileType) > 0 Then
+                                            ' A File without a file type is not counted, so the next
+                                            ' File element overwrites its slot.
+                                            tempFileNum += 1 ' Save only files with a file type designated
                                         End If
                                     End With
-                                Case "FoundModules"
-                                    MyTryParseUInt16(xmlreader.GetAttribute("internalId"), foundModulesID)
-                                Case Else
-                            End Select
-                        Case "DeviceContentMapEntry"
-                            devContent = xmlreader.GetAttribute("DevContent")
-                            ' Only the first DeviceContentMapEntry whose DevContent matches the
-                            ' mapping id, ignoring case, replaces the file name. The count is
-                            ' reset for each File element.
-                            If mapEntryCount = 0 Then
-                                If String.Compare(devContent, tempFileArray(tempFileNum - 1).MappingId, True) = 0 Then
-                                    tempFileArray(tempFileNum - 1).FileName = xmlreader.GetAttribute("FileName")
-                                    mapEntryCount += 1
                                 End If
-                            End If
-                            Continue While
-                        Case Else
-                    End Select
-                Case Else
-            End Select
-        End While
-        xmlreader.Close()
+                            Case "DeviceTableParameter"
+                                Select Case xmlreader.GetAttribute("type")
+                                    Case "DeviceFileVersion"  'the mapped version
+                                        ' These parameters apply to the last saved File entry, so they
+                                        ' must follow a File element that has a file type; with no
+                                        ' saved entry, tempFileNum - 1 is -1.
+                                        With tempFileArray(tempFileNum - 1)
+                                            MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devVerID)
+                                            Dim devVerType = DeviceXml.XlatType(xmlreader.GetAttribute("dataType"))
+                                            .DeviceVersion = "---"
+                                            devVer = Space$(256)
+                                            ' The buffer is used only when the read returns 1;
+                                            ' otherwise the version stays "---".
+                                            If ZalvoviaLib.ZALVOVIA_ReadValue(devVerID, 0, devVer) = 1 Then .DeviceVersion = ZalvoviaLib.Trim0(devVer)
+                                        End With
+                                    Case "DeviceFileMapping"
+                                        With tempFileArray(tempFileNum - 1)
+                                            MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devContentMapID)
+                                            Dim devContentType = DeviceXml.XlatType(xmlreader.GetAttribute("dataType"))
+                                            .MappingId = "---"
+                                            devContent = Space$(256)
+                                            If ZalvoviaLib.ZALVOVIA_ReadValue(devContentMapID, 0, devContent) = 1 Then
+                                                mapId = ZalvoviaLib.Trim0(devContent)
+                                                ' Only these data types set the mapping id; any other
+                                                ' type leaves "---".
+                                                Select Case devContentType
+                                                    Case XmlVars.STRING : .MappingId = mapId
+                                                    Case XmlVars.UINT8 : .MappingId = ServiceFunctions.TrimDecimalPoint(mapId)
+                                                    Case XmlVars.INT8, XmlVars.INT16 : .MappingId = mapId
+                                                End Select
+                                            End If
+                                        End With
+                                    Case "FoundModules"
+                                        MyTryParseUInt16(xmlreader.GetAttribute("internalId"), foundModulesID)
+                                    Case Else
+                                End Select
+                            Case "DeviceContentMapEntry"
+                                devContent = xmlreader.GetAttribute("DevContent")
+                                ' Only the first DeviceContentMapEntry whose DevContent matches the
+                                ' mapping id, ignoring case, replaces the file name. The count is
+                                ' reset for each File element.
+                                If mapEntryCount = 0 Then
+                                    If String.Compare(devContent, tempFileArray(tempFileNum - 1).MappingId, True) = 0 Then
+                                        tempFileArray(tempFileNum - 1).FileName = xmlreader.GetAttribute("FileName")
+                                        mapEntryCount += 1
+                                    End If
+                                End If
+                                Continue While
+                            Case Else
+                        End Select
+                    Case Else
+                End Select
+            End While
+        Finally
+            xmlreader.Close()
+        End Try
     End Sub
 
 
@@ -220,9 +223,12 @@ Public Class FirmwareUpdateDialog
 
         Me.Cursor = Cursors.WaitCursor
         Dim pathName As String = IniVar.mIniVar.ConfigDir + "\" + IniVar.mIniVar.DeviceName + "\" + ComboBox1.Text
-        ' mFileNum is reset along with the grid so both lists rebuild together.
+        ' mFileNum, and the last package's config entries, are reset along with the grid so the
+        ' lists rebuild together; a package without a config lists nothing.
         DataGridView1.Rows.Clear()
         mFileNum = 0
+        tempFileNum = 0
+        foundModulesID = 0
         Using archive As ZipArchive = ZipFile.OpenRead(pathName)
             For Each entry As ZipArchiveEntry In archive.Entries
                 If String.Compare(entry.Name, FIRMWARE_CONFIG_FILE, True) = 0 Then
@@ -294,7 +300,7 @@ Public Class FirmwareUpdateDialog
                     End With
                 Next
             End If
-            File.Delete(configPath)
+            If configPath IsNot Nothing Then File.Delete(configPath)
         End Using
         Me.Cursor = Cursors.Default
     End Sub
@@ -313,9 +319,10 @@ Public Class FirmwareUpdateDialog
             ComboBox1.Items.Add(fileNameParts)
             dashPos = InStr(fileNameParts, "-")
             If dashPos > 0 Then
-                fileVersion = Mid(fileNameParts, dashPos + 1)
-                ' The text after the first dash, including ".zip", is compared as a string. Files
-                ' without a dash are listed but never preselected.
+                fileVersion = String.Join(".", Mid(fileNameParts, dashPos + 1).Split("."c).Select(Function(p) p.PadLeft(10, "0"c)))
+                ' The text after the first dash, including ".zip", is compared as a string, each
+                ' dot-separated part padded with zeros so that 10 ranks above 9. Files without a
+                ' dash are listed but never preselected.
                 If fileVersion > highVersion Then
                     highVersion = fileVersion
                     highVersionNdx = itemNdx

@@ -98,7 +98,12 @@ Public Class FunctionDialog
     End Function
 
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Also restarts the timer, which error paths in WriteEdit and WriteList stop.
+        ' Also restarts the timer, which error paths in WriteEdit and WriteList stop. After a failed
+        ' stage it is the Close button, and it closes the dialog.
+        If mErrFlag Then
+            Me.Close()
+            Return
+        End If
         mOK = True
         Timer1.Enabled = True
     End Sub
@@ -111,12 +116,12 @@ Public Class FunctionDialog
 
     ''' <summary>
     ''' Runs on every close, so polling stops and any transfer is aborted whatever way the dialog is
-    ''' closed.
+    ''' closed. Only the close after the last stage keeps OK; any other close gives Cancel.
     ''' </summary>
     Private Sub FunctionDialog_Closing(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closing
         Timer1.Enabled = False
         ZALVOVIA_AbortFileTransfer()
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
     ''' <summary>
     ''' FunctionAddr must be set before the dialog is shown, because the XML scan matches against
@@ -404,6 +409,7 @@ Public Class FunctionDialog
             r.Close()
 
         Catch ex As Exception
+            If r IsNot Nothing Then r.Close()
             ServiceFunctions.ErrorBox2("Unexpected Exception", ex.Message)
         End Try
 
@@ -569,6 +575,10 @@ Public Class FunctionDialog
         Dim value As String
 
         Me.Cursor = Cursors.WaitCursor
+        ' The rows' controls are disposed, freeing their window handles; the error label is kept.
+        For Each ctrl As Control In GroupBox1.Controls.Cast(Of Control)().ToList()
+            If ctrl IsNot Label1 Then ctrl.Dispose()
+        Next
         GroupBox1.Controls.Clear()
         mOK = False
         ' Rows are placed every 36 px from y=30 (30, 66, 102, 138, ...). The error label sits at
@@ -707,11 +717,18 @@ Public Class FunctionDialog
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Dim res As Integer
 
+        ' After an error the state machine stops: the message is shown and OK becomes an enabled
+        ' Close button.
         If mErrFlag Then
             Timer1.Enabled = False
+            GroupBox1.Controls.Add(Label1)
             Me.Label1.Text = mErrMsg
             Me.Label1.Visible = True
             ShowClose()
+            For Each ctrl As Control In Me.Controls
+                ctrl.Enabled = True
+            Next
+            Return
         End If
 
         Select Case mFncState

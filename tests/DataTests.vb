@@ -190,6 +190,7 @@ Public Class DataTests
                    Dim csv As String = Path.Combine(Root, "data.csv")
                    Dialogs.ChooseFile(csv)
                    f.SaveDataAsMenuItem4.PerformClick()
+                   File.AppendAllLines(csv, {"", "SampleDrive;1.1"}) ' a blank and a short line are passed over
                    SetDeviceValue("1004", "7.5")
                    Dim seen = AnswerCompare()
                    Dialogs.ChooseFile(csv)

@@ -197,4 +197,32 @@ Public Class FirmwareTests
         End Sub)
     End Sub
 
+    <Fact>
+    Public Sub SupervisionResumesWhenNoDefinitionFitsTheUpdatedDevice()
+        Ui.Run(Sub()
+            Dim f As Form1 = StartProgram()
+            DeviceMenuTests.ShowMenu(f, "3")
+            Dim bus As Control = DeviceMenuTests.Box(f, "3.3")
+            SetDeviceValue("1102", "590")
+            Pump(Function() bus.Text = "590", 5, "supervision to run")
+            Dialogs.Answer(Of FirmwareUpdateDialog)(
+                Sub(d)
+                    Pump(Function() d.OK_Button.Enabled, 5, "OK")
+                    d.OK_Button.PerformClick()
+                    File.Delete(Path.Combine(mIniVar.TempDir, "Firmware", "sdrive_uc1_v5.hex")) ' no delay dialog follows
+                End Sub)
+            Dialogs.Answer(Of FirmwareUpdateResult)(
+                Sub(d)
+                    ' the device now reports an identity that no definition file fits
+                    File.WriteAllText(DeviceFile, File.ReadAllText(DeviceFile).Replace("identity=1001;2.1;SampleDrive", "identity=1001;2.1;OtherDrive"))
+                    File.SetLastWriteTime(DeviceFile, Now.AddSeconds(1))
+                    d.Ok_Button.PerformClick()
+                End Sub)
+            f.UpdateFirmwareToolStripMenuItem.PerformClick()
+            Assert.True(Dialogs.SeenText("Cannot find  Device Data Definition file"))
+            SetDeviceValue("1102", "600")
+            Pump(Function() bus.Text = "600", 5, "supervision to resume")
+        End Sub)
+    End Sub
+
 End Class

@@ -24,8 +24,9 @@ Public Class WorkspaceTests
     Public Sub SaveAsSaveAndOpenBringTheEditedValueBack()
         Ui.Run(Sub()
                    Dim f As Form1 = StartProgram()
-                   Dim ws As String = Path.Combine(Root, "ws.xml")
+                   Dim ws As String = Path.Combine(Root, "R&D's ws.xml"), name As String = "A&B <""1"">"
                    Edit("1200.0")
+                   ZalvoviaLib.ZALVOVIA_SetVarValue(1010, 11, name, 0)
                    Pump(Function() f.ToolStripModStatus1.Text = "Modified", 2, "Modified")
                    Dialogs.ChooseFile(ws)
                    f.SaveAsToolStripMenuItem.PerformClick()
@@ -40,11 +41,13 @@ Public Class WorkspaceTests
                    Assert.Contains("internalId=""0x3EB"" type=""Float32"" value=""1300.0""", File.ReadAllText(ws))
 
                    Edit("1.0")
+                   ZalvoviaLib.ZALVOVIA_SetVarValue(1010, 11, "x", 0)
                    Dialogs.ChooseFile(ws)
                    AnswerDataSetup(FromWorkspace:=True)
                    f.OpenToolStripMenuItem.PerformClick()
                    WaitAnswered(f)
                    Assert.Equal("1300.0", TableValue(Setpoint))
+                   Assert.Equal(name, TableValue(1010))
                    Assert.DoesNotContain(Dialogs.Seen, Function(s) s.StartsWith("EXCEPTION") OrElse s.StartsWith("UNEXPECTED"))
                End Sub)
     End Sub
@@ -69,6 +72,8 @@ Public Class WorkspaceTests
     Public Sub OffLineOpenLoadsTheFileWithoutDevice()
         Ui.Run(Sub()
                    Dim ws As String = SavedWorkspace()
+                   ' the access level saved in the workspace (Service) is kept
+                   File.WriteAllText(ws, File.ReadAllText(ws).Replace("""0x3F4"" type=""Enum"" value=""1""", """0x3F4"" type=""Enum"" value=""2"""))
                    Fresh()
                    Dialogs.Answer(Of ErrorDialogWithOffline)(Sub(d) d.OffLine_Button.PerformClick())
                    Dim f As Form1 = Launch({"ConnectionString=COM5:9600,E,8,1@247"})
@@ -76,6 +81,7 @@ Public Class WorkspaceTests
                    Dialogs.ChooseFile(ws)
                    f.ButtonBar0.PerformClick()
                    Assert.Equal("1234.5", TableValue(Setpoint))
+                   Assert.Equal("2", TableValue(1012))
                    Assert.Equal("Disconnected", f.LinkStatusLabel1.Text)
                    Assert.StartsWith("Open Device Workspace...", Dialogs.Seen.Last())
                End Sub)

@@ -446,6 +446,7 @@ Partial Public Class Form1
                 If Not GetCompatibleDeviceFileName(mIniVar.DeviceFileName, mIniVar.DeviceFileVersion, mIniVar.DeviceVersion, mIniVar.PackageVersion) Then
                     ErrorBox2("Cannot find  Device Data Definition file", "for Device " & FormatDeviceName(mIniVar.DeviceID, mIniVar.DeviceName, mIniVar.DeviceVersion))
                     Me.Cursor = Cursors.Default
+                    StartSupervisionCommunication(1000)
                     Exit Sub
                 End If
                 ' A version mismatch is only reported; the closest compatible definition file is
@@ -510,8 +511,9 @@ Partial Public Class Form1
         MyOpenFileDialog.Filter = "CSV Files|*.csv|All Files|*.*"
         MyOpenFileDialog.Title = "Save Device Data File As..."
         If MyOpenFileDialog.ShowDialog() = DialogResult.OK Then
-            SaveDeviceDataToFile(MyOpenFileDialog.FileName)
-            mIniVar.DataFileName = MyOpenFileDialog.FileName
+            If SaveDeviceDataToFile(MyOpenFileDialog.FileName) Then
+                mIniVar.DataFileName = MyOpenFileDialog.FileName
+            End If
         End If
     End Sub
 
@@ -519,8 +521,7 @@ Partial Public Class Form1
     Private Function LoadDeviceDataFromFile(FileName As String, ByRef nv As Integer) As Boolean
         nv = 0
         If System.IO.File.Exists(FileName) Then
-            Dim FileReader As System.IO.StreamReader
-            FileReader = New System.IO.StreamReader(FileName)
+            Using FileReader As New System.IO.StreamReader(FileName)
             Dim count As Integer = 0
             Dim myString As String()
             Dim vId As UInt16
@@ -537,7 +538,7 @@ Partial Public Class Form1
                             Exit While
                         End If
                     End If
-                    If MyTryParseUInt16(myString(3), vId) Then
+                    If UBound(myString) >= 5 AndAlso MyTryParseUInt16(myString(3), vId) Then
                         ' Read-only variables are skipped, and nv counts only values the library
                         ' accepted with a return of 1.
                         If Not IsVarReadOnly(vId) Then
@@ -549,7 +550,7 @@ Partial Public Class Form1
                 End If
                 count += 1
             End While
-            FileReader.Close()
+            End Using
 
         End If
         ' A file that sets no variable returns False with nv 0, shown as "Cannot load".
@@ -559,7 +560,7 @@ Partial Public Class Form1
     Private Function SaveDeviceDataToFile(FileName As String) As Boolean
         Dim bSaved As Boolean = False
         Try
-            Dim FileWriter As New System.IO.StreamWriter(FileName)
+            Using FileWriter As New System.IO.StreamWriter(FileName)
 
             Dim mCat As String = ""
             Dim mDsc As String = ""
@@ -576,7 +577,7 @@ Partial Public Class Form1
                 FileWriter.WriteLine(mIniVar.DeviceName & ";" & mSsc & ";" & mVi & ";0x" & Hex(mId) & ";" & DeviceXml.TypeName(mTp) & ";" & mDsc & ";" & IIf(mRO, "R/O", "R/W"))
                 index += 1
             End While
-            FileWriter.Close()
+            End Using
             bSaved = True
             AutoCloseDialog.MsgBoxEx("Saved to " & FileName, MsgBoxStyle.Information, "Save Device Data", 3)
         Catch ex As Exception

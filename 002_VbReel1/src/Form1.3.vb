@@ -9,7 +9,7 @@ Partial Public Class Form1
         Dim ElementName As String
         Dim ParamCount As Integer = 0
 
-        Dim rd As XmlTextReader
+        Dim rd As XmlTextReader = Nothing
 
         If File.Exists(FileName) Then
             Try
@@ -51,6 +51,7 @@ Partial Public Class Form1
                 rd.Close()
                 ret = True
             Catch ex As Exception
+                If rd IsNot Nothing Then rd.Close()
                 ErrorBox2("File Corrupted. Workspace might not have been correctly loaded", ex.Message)
                 ' A read error still returns True; only a missing file returns False. Parameters
                 ' applied before the error stay in place.
@@ -70,7 +71,9 @@ Partial Public Class Form1
             lFlag = ReadLoginParameterFromXml(s, Nothing, Nothing)
             v = CUInt(s)
             If lFlag Then
-                ZALVOVIA_GetVarValue(CUShort(v), XlatType("enum"), CStr(t))
+                s = Space(256)
+                ZALVOVIA_GetVarValue(CUShort(v), XlatType("enum"), s)
+                t = Val(Trim0(s))
                 If t = 0 Then
                     ZALVOVIA_SetVarValue(CUShort(v), XlatType("enum"), "1", 0)
                 End If
@@ -81,12 +84,11 @@ Partial Public Class Form1
 
     Private Sub SaveDeviceWorkspaceFile(FileName As String)
         Try
-            Dim sw As StreamWriter
-            sw = New StreamWriter(FileName)
-            sw.WriteLine("<workspace name=""" & Path.GetFileName(FileName) & """>")
+            Using sw As New StreamWriter(FileName)
+            sw.WriteLine("<workspace name=""" & System.Security.SecurityElement.Escape(Path.GetFileName(FileName)) & """>")
             sw.Write("   <project")
             sw.Write(" lib=""" & mIniVar.ProtocolType & """ id=""" & mIniVar.DeviceID & """")
-            sw.Write(" version=""" & mIniVar.DeviceFileVersion & """ name=""" & mIniVar.DeviceName & """")
+            sw.Write(" version=""" & mIniVar.DeviceFileVersion & """ name=""" & System.Security.SecurityElement.Escape(mIniVar.DeviceName) & """")
             sw.Write(" DataModelFile=""" & mIniVar.DeviceFileName & """")
             ' Port 3 is written as "COM3" and address 16 as "0x10".
             sw.WriteLine(" port=""COM" & mIniVar.CommPort & """ baud=""" & mIniVar.BaudRate & """ address=""0x" & Hex(mIniVar.DeviceAddr) & """ />")
@@ -97,12 +99,12 @@ Partial Public Class Form1
             Dim Vvalue As String = ""
             Do While GetDataVar(ix, Vname, KeyVar, VarType, Vvalue)
                 ' The key is written as hex with a 0x prefix, so 26 becomes internalId="0x1A". The
-                ' loader passes this text to MyTryParseUInt16.
-                sw.WriteLine("    <param name=""" & Vname & """ internalId=""0x" & Hex(KeyVar) & """ type=""" & TypeName(VarType) & """ value=""" & Vvalue & """ />")
+                ' loader passes this text to MyTryParseUInt16. Name and value are escaped as XML text.
+                sw.WriteLine("    <param name=""" & System.Security.SecurityElement.Escape(Vname) & """ internalId=""0x" & Hex(KeyVar) & """ type=""" & TypeName(VarType) & """ value=""" & System.Security.SecurityElement.Escape(Vvalue) & """ />")
                 ix += 1
             Loop
             sw.WriteLine("</workspace>")
-            sw.Close()
+            End Using
             ' The dirty flag is cleared only after the file is closed, so a write that throws
             ' leaves it set.
             ZALVOVIA_ResetDirtyFlag()
@@ -186,13 +188,13 @@ Partial Public Class Form1
     Private Sub SaveAlarms(dgv As DataGridView)
         ' An empty grid opens no save dialog.
         If dgv.Rows.Count > 0 Then
-            Dim SFD As New SaveFileDialog, SW As StreamWriter
+            Dim SFD As New SaveFileDialog
             Dim i As Integer, j As Integer, s As String
             SFD.Filter = "Comma Separated Values|*.csv|All Files|*.*"
             SFD.Title = "Save Alarm List As..."
             If SFD.ShowDialog = DialogResult.OK Then
                 Try
-                    SW = New StreamWriter(SFD.FileName)
+                    Using SW As New StreamWriter(SFD.FileName)
                     j = dgv.ColumnCount
                     For Each Row As DataGridViewRow In dgv.Rows
                         s = ""
@@ -203,7 +205,7 @@ Partial Public Class Form1
                         Next
                         SW.WriteLine(s)
                     Next
-                    SW.Close()
+                    End Using
                 Catch ex As Exception
                     ErrorBox2("Cannot write Alarms file", SFD.FileName)
                 End Try
@@ -556,7 +558,7 @@ OffLineSkip:
                                 Exit Do
                             End If
                         End If
-                        If MyTryParseUInt16(s(3), MyKey) Then
+                        If UBound(s) >= 5 AndAlso MyTryParseUInt16(s(3), MyKey) Then
                             ' Field 1 is the group, 2 the name, 3 the key, 4 the type and 5 the
                             ' value. Read-only keys and "Function" entries are not read from the
                             ' device.

@@ -95,9 +95,9 @@ Public Class TransmissionLogForm
 
         If sfdExportLog.ShowDialog = Windows.Forms.DialogResult.OK Then
             Try
-                Dim sw As New System.IO.StreamWriter(sfdExportLog.FileName)
+                Using sw As New System.IO.StreamWriter(sfdExportLog.FileName)
                 sw.WriteLine(TextBox1.Text)
-                sw.Close()
+                End Using
                 MsgBoxEx("Saved to " & sfdExportLog.FileName, MsgBoxStyle.Information, "Log Data", 3)
             Catch ex As Exception
                 ErrorBox2("Unexpected Exception", ex.Message)

@@ -129,6 +129,10 @@ Public Class DataloggerTests
                     Assert.False(d.ButtonAdd.Enabled) ' eight at most
                     d.DataGridView1.CurrentCell = d.DataGridView1.Rows(7).Cells(1)
                     d.ButtonRemove.PerformClick()
+                    d.DataGridView1.ClearSelection() ' rows but none selected
+                    Wait(0.5)
+                    Assert.False(d.ButtonRemove.Enabled Or d.ButtonLimits.Enabled Or d.ButtonMoveUp.Enabled Or d.ButtonMoveDown.Enabled)
+                    Assert.True(d.OK_Button.Enabled)
                     d.DataGridView1.CurrentCell = d.DataGridView1.Rows(1).Cells(1)
                     Wait(0.5)
                     d.ButtonMoveUp.PerformClick()
@@ -152,6 +156,19 @@ Public Class DataloggerTests
             Assert.EndsWith(";-50.5;250.0", lines(2)) ' reversed limits swapped
             Assert.Equal(7, v.Chart1.Series.Count)
             Assert.DoesNotContain(Dialogs.Seen, Function(x) x.StartsWith("EXCEPTION"))
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheDevicePeriodStartStaysOff()
+        Ui.Run(Sub()
+            Dim v As GraphicDataViewer = OpenViewer(StartProgram(Lacking:={"1311"}))
+            Assert.True(Dialogs.SeenText("Unable to read parameters"))
+            Assert.False(v.ButtonStartStop.Enabled)
+            ChooseTracks(v, Current)
+            v.ComboMode.SelectedIndex = 1
+            v.ComboMode.SelectedIndex = 0
+            Assert.False(v.ButtonStartStop.Enabled)
         End Sub)
     End Sub
 
@@ -266,6 +283,8 @@ Public Class DataloggerTests
             Dialogs.ChooseFile(csv) ' the same dataset: no question
             v.ButtonImport.PerformClick()
             Assert.Equal(t, Trace())
+            Assert.Equal(t.Length \ 2, v.Chart1.Series(0).Points.Count) ' the file's samples, not the run's
+            Assert.True(Math.Abs((t(0) + 3000.0) / 60 - v.Chart1.Series(0).Points(0).YValues(0)) < 0.001)
             Dim before As String = File.ReadAllText(Dds())
             Dialogs.Click("different DataSet", "No")
             Dialogs.Answer(Of GraphDataSetupDialog)(
@@ -284,10 +303,16 @@ Public Class DataloggerTests
             ChooseTracks(v, Current) ' a third track
             Assert.False(File.Exists(TraceFile()))
             Dim saved As String = File.ReadAllText(Dds()), broken As String = Path.Combine(Root, "broken.csv")
-            File.WriteAllLines(broken, lines.Where(Function(l) Not l.StartsWith("[Data]")))
-            Dialogs.ChooseFile(broken)
-            v.ButtonImport.PerformClick()
-            Assert.True(Dialogs.SeenText("File corrupted (missing [Data] section)"))
+            For Each c In {(lines.Where(Function(l) Not l.StartsWith("[Data]")), "missing [Data] section"),
+                           (lines.Select(Function(l) If(l.StartsWith("Period;"), "Period;200 ms;;", l)), "wrong [File] section"),
+                           (lines.Select(Function(l, i) If(i = 7, "", l)), "wrong data for [Channels] section"),
+                           (lines.Select(Function(l, i) If(i = 11, "#" & l, l)), "incorrect [Data] value")}
+                File.WriteAllLines(broken, c.Item1)
+                Dialogs.ChooseFile(broken)
+                v.ButtonImport.PerformClick()
+                Assert.True(Dialogs.SeenText("File corrupted (" & c.Item2 & ")"))
+                Assert.Empty(Directory.GetFiles(Path.Combine(Root, "temp"), "CSV_import_*"))
+            Next
             Assert.Equal(saved, File.ReadAllText(Dds()))
             Assert.Equal(3, v.Chart1.Series.Count)
 

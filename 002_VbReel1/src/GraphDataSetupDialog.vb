@@ -65,16 +65,17 @@ Public Class GraphDataSetupDialog
 
     ''' <summary>
     ''' Polled every 300 ms instead of handling selection events. Buttons that read SelectedRows(0)
-    ''' are enabled only while the grid has rows, and Add only below eight rows.
+    ''' are enabled only while a row is selected, OK while the grid has rows, and Add only below
+    ''' eight rows.
     ''' </summary>
     Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
         Dim numRows As Integer = DataGridView1.Rows.Count      'data rows
         Dim SelRow As Integer = -1                        'init indicates that there is no selected row
-        Dim fAnyRowSelected = (numRows > 0)
+        Dim fAnyRowSelected = (DataGridView1.SelectedRows.Count > 0)
         If fAnyRowSelected Then SelRow = DataGridView1.SelectedRows(0).Index
         Me.ButtonAdd.Enabled = (Me.ComboVarName.SelectedIndex >= 0) AndAlso numRows < 8
         Me.ButtonRemove.Enabled = fAnyRowSelected
-        Me.OK_Button.Enabled = fAnyRowSelected
+        Me.OK_Button.Enabled = (numRows > 0)
         Me.ButtonMoveUp.Enabled = fAnyRowSelected And (SelRow > 0)
         ' With a single row, 0 < 0 is false, so neither move button is enabled.
         Me.ButtonMoveDown.Enabled = fAnyRowSelected And (SelRow < numRows - 1)

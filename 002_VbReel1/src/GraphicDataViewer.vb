@@ -174,7 +174,7 @@ Public Class GraphicDataViewer
     ButtonStartStop.Text = "Start"
     Timer1.Enabled = False
 
-    ButtonStartStop.Enabled = (IniVar.mIniVar.Alive And Not IniVar.mIniVar.UnknownDevice)
+    ButtonStartStop.Enabled = (IniVar.mIniVar.Alive And Not IniVar.mIniVar.UnknownDevice And updatePeriodDO <> 0 And cycleStampIndernalId <> 0)
     ButtonExport.Enabled = (IniVar.mIniVar.Alive And Not IniVar.mIniVar.UnknownDevice)
 
   End Sub
@@ -186,12 +186,14 @@ Public Class GraphicDataViewer
   End Sub
 
   ''' <summary>
-  ''' Gives back the main-window buttons locked while the graph ran; the supervision controls come
-  ''' back only when supervision restarts.
+  ''' Gives back the main-window buttons and menu items locked while the graph ran; the supervision
+  ''' controls come back only when supervision restarts.
   ''' </summary>
   Private Sub GraphicDataViewer_Closed(sender As Object, e As EventArgs) Handles Me.Closed
     My.Forms.Form1.ButtonBar1.Enabled = True
+    My.Forms.Form1.ReadDataMenuItem3.Enabled = True
     My.Forms.Form1.ButtonBar2.Enabled = True
+    My.Forms.Form1.WriteDataMenuItem8.Enabled = True
     ZalvoviaLib.ZALVOVIA_DeleteTrackFile()
     If (DeviceXml.StartSupervisionData()) Then
       My.Forms.Form1.ButtonBar3.Enabled = True
@@ -418,7 +420,7 @@ Public Class GraphicDataViewer
 
             LabelScaleX.Text = mSecsPerDivX & " [s] per Div"
 
-            If (ComboMode.SelectedIndex = 1) Then
+            If (ComboMode.SelectedIndex = 1 And updatePeriodDO <> 0) Then
                 Dim PageNum As Long
                 Dim Scroll As HScrollBar = HScrollBar1
 
@@ -427,8 +429,8 @@ Public Class GraphicDataViewer
                 ' the current position is redrawn.
                 PageNum = ZalvoviaLib.ZALVOVIA_SetDataFilePage(-1, mSecsPerPageX * (1000 / updatePeriodDO), mTracksNum)
                 With Scroll
-                    .LargeChange = mSecsPerPageX * 10
-                    .SmallChange = mSecsPerPageX
+                    .LargeChange = mSecsPerPageX * 1000 / updatePeriodDO
+                    .SmallChange = 1000 / updatePeriodDO
                     .Maximum = PageNum
                 End With
                 HScrollBar1_Scroll(Nothing, Nothing)
@@ -639,7 +641,7 @@ Public Class GraphicDataViewer
     Dim visible As Boolean
 
         visible = (index = 0)
-        ButtonStartStop.Enabled = (visible And IniVar.mIniVar.Alive And Not IniVar.mIniVar.UnknownDevice)
+        ButtonStartStop.Enabled = (visible And IniVar.mIniVar.Alive And Not IniVar.mIniVar.UnknownDevice And updatePeriodDO <> 0 And cycleStampIndernalId <> 0)
         ButtonDataSet.Enabled = visible
         ButtonExport.Enabled = (visible And IniVar.mIniVar.Alive And Not IniVar.mIniVar.UnknownDevice)
         ButtonImport.Enabled = visible
@@ -666,7 +668,7 @@ Public Class GraphicDataViewer
             Dim PageNum As Long
             Dim Scroll As HScrollBar = HScrollBar1
 
-            If (mTracksNum > 0) Then
+            If (mTracksNum > 0 And updatePeriodDO <> 0) Then
                 ZalvoviaLib.ZALVOVIA_SetDataSource(1)
                 PageNum = ZalvoviaLib.ZALVOVIA_SetDataFilePage(-1, mSecsPerPageX * (1000 / updatePeriodDO), mTracksNum)
 
@@ -857,6 +859,15 @@ Public Class GraphicDataViewer
 
                     TimeStep = updatePeriodDO
                     mTimeTick = 0
+                    ' The replay starts an empty window at 0 s, also over the samples of a live run
+                    For index = 0 To mTracksNum - 1
+                        Chart1.Series(index).Points.Clear()
+                    Next
+                    With Chart1.ChartAreas(0).AxisX
+                        .Minimum = 0
+                        .Maximum = mSecsPerPageX
+                    End With
+                    AddPhantomPoints()
 
                     If System.IO.File.Exists(OriginalReeldmFileName) Then
 
@@ -1227,12 +1238,10 @@ Public Class GraphicDataViewer
       TotalLine = Mid(TotalLine, i + 1)
       i = InStr(TotalLine, ";")
     End If
-    If i > 0 Then
+    If i > 0 AndAlso UShort.TryParse(Strings.Left(TotalLine, i - 1), CsvImportData.updatePeriodDO) Then
 
 
-      StrValue = Strings.Left(TotalLine, i - 1)
       'viene letto ma non è letto il resto della dinea
-      CsvImportData.updatePeriodDO = CInt(StrValue)
 
         Else
 
@@ -1365,7 +1374,7 @@ Public Class GraphicDataViewer
       ' Up to five trailing ';' are removed before the line is stored and parsed.
       For J1 = 0 To 4
 
-        StrValue = Mid(TotalLine, Len(TotalLine), 1)
+        StrValue = Strings.Right(TotalLine, 1)
 
         If StrValue = ";" Then
 
@@ -1535,7 +1544,7 @@ Public Class GraphicDataViewer
     ' "Index;A;B;C" becomes "Index;A;B;C;" and matches "A;B;C;".
     If k = 1 Then
 
-      StrValue = Mid(TotalLine, Len(TotalLine), 1)
+      StrValue = Strings.Right(TotalLine, 1)
 
       If StrValue = ";" Then
 
@@ -1631,10 +1640,8 @@ Public Class GraphicDataViewer
 
             i = InStr(TotalLine, ";")
 
-            If (i > 0) Then
+            If (i > 0) AndAlso Long.TryParse(Strings.Left(TotalLine, i - 1), val_fin) Then
 
-                StrValue = Strings.Left(TotalLine, i - 1)
-                val_fin = CType(StrValue, Long)
                 TotalLine = Mid(TotalLine, i + 1)
 
           Else

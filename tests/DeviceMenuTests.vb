@@ -196,6 +196,62 @@ Public Class DeviceMenuTests
                End Sub)
     End Sub
 
+    ' The sample package with its default.xml changed by Edit, in the test's own Devices folder.
+    Private Shared Sub OwnPackage(Edit As Func(Of String, String))
+        Dim zip As String = Path.Combine(Root, "Devices", "SampleDrive", "SampleDrive-1.0.zip")
+        Directory.CreateDirectory(Path.GetDirectoryName(zip))
+        File.Copy(Path.Combine(BinDir, "Devices", "SampleDrive", "SampleDrive-1.0.zip"), zip)
+        Using a As Compression.ZipArchive = Compression.ZipFile.Open(zip, Compression.ZipArchiveMode.Update)
+            Dim xml As String
+            Using r As New StreamReader(a.GetEntry("default.xml").Open())
+                xml = r.ReadToEnd()
+            End Using
+            a.GetEntry("default.xml").Delete()
+            Using w As New StreamWriter(a.CreateEntry("default.xml").Open())
+                w.Write(Edit(xml))
+            End Using
+        End Using
+        File.AppendAllLines(IniFileName(), {"ConfigDir=" & Path.Combine(Root, "Devices")})
+    End Sub
+
+    <Fact>
+    Public Sub HiddenListEntriesAndConversionRangesFromOtherParameters()
+        Ui.Run(Sub()
+                   ' V/f control is listed with service access only; the speed reference (2.13) is a
+                   ' percentage of the range from minimum speed to maximum speed.
+                   Fresh()
+                   OwnPackage(Function(x) x.Replace("TextIDRef=""T.Item.Mode.Basic""/>", "TextIDRef=""T.Item.Mode.Basic"">" & vbLf &
+                                 "<VisibilityDependencies DependencyLogic=""And""><DependencyRef>Dep.ServiceAccess</DependencyRef>" & vbLf & "</VisibilityDependencies></EnumerationElementNode>").
+                       Replace("</Dimensions>", "</Dimensions><DODependendDimensionConversion ID=""Conv.SpeedRange"" EnumDORef=""DO.EnumData.1020"">" &
+                               "<OrdinalDoDepDimConvItem ID=""Conv.Std"" EnumOrdinalRef=""Item.Mode.Standard"" DimensionRef=""Dim.Speed"" MinParameterRef=""DO.Float32Data.1001"" MaxParameterRef=""DO.Float32Data.1002""/></DODependendDimensionConversion>").
+                       Replace("<Section ID=""Sec.2-1.Advanced""", "<NumeralParameter ID=""Par.SpeedRef"" Name=""SpeedReference"" ParameterIDRef=""DO.Float32Data.1121"" TextIDRef=""T.Par.SpeedSetpoint"" MenuNumber=""2.13"" MinValue=""0"" MaxValue=""100"" ConversionRef=""Conv.SpeedRange""/><Section ID=""Sec.2-1.Advanced"""))
+                   SetDeviceValue("1001", "200")
+                   SetDeviceValue("1121", "25")
+                   AnswerDataSetup()
+                   Dim f As Form1 = Launch()
+                   WaitAnswered(f)
+                   ShowMenu(f, "2")
+                   Dim speedRef As TextBox = Box(f, "2.13")
+                   Assert.Equal("600", speedRef.Text)
+                   Type(speedRef, "2000")
+                   Saw("Value must be less or equal to 1800")
+                   Type(speedRef, "1000")
+                   Assert.Equal(50.0, ZalvoviaLib.ConvertToDouble(DeviceValue(1121)), 3)
+                   Pump(Function() Box(f, "2.13") IsNot speedRef, 5, "the panel to be drawn again")
+                   Type(Box(f, "2.2"), "600")
+                   Pump(Function() Box(f, "2.13").Text = "1200", 5, "the speed reference to follow the minimum speed")
+
+                   ' The device refuses the control mode: the box shows the mode it has again.
+                   Dim mode As ComboBox = Box(f, "2.1")
+                   Assert.Equal({"Sensorless vector", "Closed loop vector"}, mode.Items.Cast(Of String)())
+                   SetDeviceLine("1020", "1020;10;1;r")
+                   mode.SelectedIndex = 1
+                   Saw("Cannot write value")
+                   Assert.Equal("Sensorless vector", mode.Text)
+                   Assert.Equal("1", DeviceValue(1020))
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub SupervisionValuesFollowTheDeviceWhileTheirMenuIsShown()
         Ui.Run(Sub()

@@ -536,7 +536,7 @@ Module DeviceXml
         SupervisionMenuIndex = ""
 
 
-        Dim reader As XmlTextReader
+        Dim reader As XmlTextReader = Nothing
         Dim blockValueForCurrentParam As String = ""
         Dim currMenuID As String = ""
         Dim condParamID As String = ""
@@ -1004,6 +1004,7 @@ Module DeviceXml
             End While
             reader.Close()
         Catch ex As Exception
+            If reader IsNot Nothing Then reader.Close()
             ErrorBox2("Unexpected Exception", ex.Message)
         End Try
         Return DataObjectTable.Rows.Count > 0
@@ -1027,35 +1028,35 @@ Module DeviceXml
         section0 = ""
         readingTexts = False
 
-        Dim reader As XmlTextReader = New XmlTextReader(IniVar.mIniVar.XmlFileName)
-        reader.XmlResolver = Nothing
-        While reader.Read
-            If reader.NodeType = XmlNodeType.Element Then
-                Select Case reader.Name
-                    Case "Texts"
-                        readingTexts = True
-                    Case "Text"
-                        section0 = reader.GetAttribute("TextId")
-                    Case "LanguageText"
-                        If readingTexts Then
-                            section = XlatLang(reader.GetAttribute("LanguageIDRef"))
-                            If section = IniVar.mIniVar.LanguageID Then
-                                newrow = TextTable.NewRow
-                                newrow("LangID") = section
-                                newrow("ID") = section0
-                                newrow("Text") = reader.GetAttribute("Text")
-                                newrow("HelpText") = reader.GetAttribute("HelpText")
-                                TextTable.Rows.Add(newrow)
+        Using reader As XmlTextReader = New XmlTextReader(IniVar.mIniVar.XmlFileName)
+            reader.XmlResolver = Nothing
+            While reader.Read
+                If reader.NodeType = XmlNodeType.Element Then
+                    Select Case reader.Name
+                        Case "Texts"
+                            readingTexts = True
+                        Case "Text"
+                            section0 = reader.GetAttribute("TextId")
+                        Case "LanguageText"
+                            If readingTexts Then
+                                section = XlatLang(reader.GetAttribute("LanguageIDRef"))
+                                If section = IniVar.mIniVar.LanguageID Then
+                                    newrow = TextTable.NewRow
+                                    newrow("LangID") = section
+                                    newrow("ID") = section0
+                                    newrow("Text") = reader.GetAttribute("Text")
+                                    newrow("HelpText") = reader.GetAttribute("HelpText")
+                                    TextTable.Rows.Add(newrow)
+                                End If
                             End If
-                        End If
-                End Select
-            ElseIf reader.NodeType = XmlNodeType.EndElement Then
-                Select Case reader.Name
-                    Case "Texts" : Exit While
-                End Select
-            End If
-        End While
-        reader.Close()
+                    End Select
+                ElseIf reader.NodeType = XmlNodeType.EndElement Then
+                    Select Case reader.Name
+                        Case "Texts" : Exit While
+                    End Select
+                End If
+            End While
+        End Using
         Return LanguageTable.Rows.Count > 0
     End Function
 
@@ -1537,8 +1538,8 @@ Module DeviceXml
         Dim DecimalsPW As Integer = 0 'Parameter Web decimals
         Dim DecimalsTM As Integer = 0 '"Total Management" decimals
         Dim decimals2 As Integer = 0
-        Dim minConvParamID As String
-        Dim maxConvParamID As String
+        Dim minConvParamID As String = ""
+        Dim maxConvParamID As String = ""
 
         Dim addrPV As UInt16 = Param("Address")
         Dim ptype As UInt16 = Param("DataType")
@@ -1650,6 +1651,10 @@ Module DeviceXml
             If IsNumericString(MaxVal) = 0 Then MaxVal = "V" & GetVarAddr(MaxVal)
         End If
 
+        ' The conversion's limits are parameter references too, or numbers.
+        If Len(minConvParamID) > 0 AndAlso IsNumericString(minConvParamID) = 0 Then minConvParamID = "V" & GetVarAddr(minConvParamID)
+        If Len(maxConvParamID) > 0 AndAlso IsNumericString(maxConvParamID) = 0 Then maxConvParamID = "V" & GetVarAddr(maxConvParamID)
+
         'Check special ConversionID & UnitSelect
         If Len(dimID) > 0 Then
             Dim match, matched As Boolean, s2 As String
@@ -1701,8 +1706,8 @@ Module DeviceXml
                     d = ConvertToDouble(v0)
 
                     If Len(convID) > 0 Then
-                        min = ConvertToDouble(minConvParamID)
-                        max = ConvertToDouble(maxConvParamID)
+                        If Len(minConvParamID) > 0 Then min = ConvertToDoubleEx(minConvParamID)
+                        If Len(maxConvParamID) > 0 Then max = ConvertToDoubleEx(maxConvParamID)
 
                         d = d * (max - min) / 100 + min
                     End If
@@ -2055,17 +2060,19 @@ Module DeviceXml
 
         ops = Split(Row("ListData"), "\")
 
-        ii = 0
+        ii = -1
         k = 0
-        ' ii is the ListData position of the current value, used to restore the selection when the
-        ' write is refused.
+        ' ii is the combo index of the current value, counted over the visible entries as
+        ' NewListParam fills the box, used to restore the selection when the write is refused.
         For Each s1 As String In ops
             ops1 = Split(s1, ";")
-            If ConfigJbsV0 = ops1(0) Then
-                ii = k
-                Exit For
+            If ZALVOVIA_EvalExpr(ops1(2)) Then
+                If ConfigJbsV0 = ops1(0) Then
+                    ii = k
+                    Exit For
+                End If
+                k += 1
             End If
-            k += 1
         Next
 
         ConfigJbsV2 = "0"
@@ -2159,7 +2166,8 @@ Module DeviceXml
         Dim stn As TreeNode
 
         clr = SystemColors.WindowText
-        expr = MenuTreeTable.Rows(SubTree.Tag)!VisExpr & ""
+        ' The root node has no Tag and no expression.
+        If SubTree.Tag IsNot Nothing Then expr = MenuTreeTable.Rows(SubTree.Tag)!VisExpr & ""
 
         stn = SubTree.Parent
         If stn IsNot Nothing AndAlso stn.ForeColor = Color.Gray Then
@@ -2396,8 +2404,7 @@ Module DeviceXml
                 verf = Mid(fname, sl + 1)
                 sl = InStrRev(verf, ".")
                 If sl > 1 Then verf = Left(verf, sl - 1)
-                ' Versions are compared as text, character by character.
-                If verf > bestPackageVer Then
+                If IsNewerVersion(verf, bestPackageVer) Then
                     bestPackageVer = verf
                     bestFileName = fname
                 End If
@@ -2421,7 +2428,7 @@ Module DeviceXml
 
         ' version.txt is written only after default.xml was extracted, so a failed extraction is
         ' retried on the next scan.
-        If bestPackageVer > curPackageVer Then
+        If IsNewerVersion(bestPackageVer, curPackageVer) Then
             Dim Myfound As Boolean = False
             Try
                 Using archive As ZipArchive = ZipFile.OpenRead(workDir & "\" & bestFileName)
@@ -2445,6 +2452,19 @@ Module DeviceXml
     End Sub
 
     ''' <summary>
+    ''' True when version v is newer than w, compared part by part as numbers, e.g. "10.0" is newer
+    ''' than "9.5"; any version is newer than "".
+    ''' </summary>
+    Private Function IsNewerVersion(v As String, w As String) As Boolean
+        Dim a() As String = Split(v, "."), b() As String = Split(w, ".")
+        For i As Integer = 0 To Math.Max(a.Length, b.Length) - 1
+            Dim x As Double = If(i < a.Length, Val(a(i)), -1), y As Double = If(i < b.Length, Val(b(i)), -1)
+            If x <> y Then Return x > y
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Uses all but the last two characters as major and the last character as minor, e.g. "3.5"
     ''' gives 305 and "12.4" gives 1204. One separator and a one-digit minor are assumed.
     ''' </summary>
@@ -2466,6 +2486,7 @@ Module DeviceXml
     ''' <summary>
     ''' Picks among the extracted default-*.xml files: an exact version match first; with no
     ''' requested version, the highest one, compared as text; otherwise the nearest by DiffVersion.
+    ''' Among equal matches the newest package wins.
     ''' Package is set only on an exact match, from the file name "default-&lt;package&gt;.xml".
     ''' </summary>
     Public Function GetCompatibleDeviceFileName(ByRef DeviceFileName As String, ByRef DeviceVersion As String, Version As String, ByRef Package As String) As Boolean
@@ -2488,52 +2509,53 @@ Module DeviceXml
         fa = Directory.GetFiles(workDir, "default*.xml", SearchOption.TopDirectoryOnly)
 
         For Each f In fa
-            Dim sr As New StreamReader(f)
+            Using sr As New StreamReader(f)
 
-            sk = Path.GetFileName(f)
-            If String.Compare(sk, "default.xml", True) = 0 Then
-            Else
-                v = ""
-                Do While sr.Peek() <> -1
-                    Dim s As String = sr.ReadLine()
-                    If InStr(s, "<Version") > 0 Then
-                        k = InStr(s, " Version=""")
-                        If k > 0 Then
-                            ' InStr is 1-based and the pattern is 10 characters long, so adding 9
-                            ' gives the 0-based index of the first character inside the quotes,
-                            ' e.g. 9 + 9 = 18 in <Version Version="3.5">.
-                            k = k + 9
-                            Do While s(k) <> """"
-                                v += s(k)
-                                k = k + 1
-                            Loop
+                sk = Path.GetFileName(f)
+                If String.Compare(sk, "default.xml", True) = 0 Then
+                Else
+                    v = ""
+                    Do While sr.Peek() <> -1
+                        Dim s As String = sr.ReadLine()
+                        If InStr(s, "<Version") > 0 Then
+                            k = InStr(s, " Version=""")
+                            If k > 0 Then
+                                ' InStr is 1-based and the pattern is 10 characters long, so adding 9
+                                ' gives the 0-based index of the first character inside the quotes,
+                                ' e.g. 9 + 9 = 18 in <Version Version="3.5">.
+                                k = k + 9
+                                Do While s(k) <> """"
+                                    v += s(k)
+                                    k = k + 1
+                                Loop
 
-                            If Len(Version) = 0 Then
-                                If v > bestVersion0 Then
-                                    bestFileName0 = sk
-                                    bestVersion0 = v
+                                If Len(Version) = 0 Then
+                                    If v > bestVersion0 Then
+                                        bestFileName0 = sk
+                                        bestVersion0 = v
+                                    End If
+                                ElseIf v = Version Then
+                                    If Not found OrElse IsNewerVersion(Mid(sk, 9), Mid(bestFullFileName, 9)) Then
+                                        bestFullFileName = sk
+                                        bestFullVersion = Version
+                                        found = True
+                                    End If
+                                Else
+                                    kd = DiffVersion(v, Version)
+                                    If kd < 0 Then kd = -kd
+                                    If kd < maxkd OrElse (kd = maxkd AndAlso IsNewerVersion(Mid(sk, 9), Mid(bestFileName, 9))) Then
+                                        bestFileName = sk
+                                        bestVersion = v
+                                        maxkd = kd
+                                    End If
                                 End If
-                            ElseIf v = Version Then
-                                bestFullFileName = sk
-                                bestFullVersion = Version
-                                found = True
-                            Else
-                                kd = DiffVersion(v, Version)
-                                If kd < 0 Then kd = -kd
-                                If kd < maxkd Then
-                                    bestFileName = sk
-                                    bestVersion = v
-                                    maxkd = kd
-                                End If
+                                ' Only the first Version attribute in the file counts.
+                                Exit Do
                             End If
-                            ' Only the first Version attribute in the file counts.
-                            Exit Do
                         End If
-                    End If
-                Loop
-            End If
-            sr.Close()
-            sr = Nothing
+                    Loop
+                End If
+            End Using
         Next
 
         If found Then

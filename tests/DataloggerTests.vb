@@ -313,6 +313,10 @@ Public Class DataloggerTests
                 Assert.True(Dialogs.SeenText("File corrupted (" & c.Item2 & ")"))
                 Assert.Empty(Directory.GetFiles(Path.Combine(Root, "temp"), "CSV_import_*"))
             Next
+            File.WriteAllLines(broken, lines.Select(Function(l) If(l.StartsWith("Format;"), "Format;CSV;.", l)))
+            Dialogs.ChooseFile(broken) ' no [CSV] marker
+            v.ButtonImport.PerformClick()
+            Assert.True(Dialogs.SeenText("This is not a .csv file"))
             Assert.Equal(saved, File.ReadAllText(Dds()))
             Assert.Equal(3, v.Chart1.Series.Count)
 

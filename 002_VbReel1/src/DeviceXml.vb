@@ -2455,7 +2455,7 @@ Module DeviceXml
     ''' True when version v is newer than w, compared part by part as numbers, e.g. "10.0" is newer
     ''' than "9.5"; any version is newer than "".
     ''' </summary>
-    Private Function IsNewerVersion(v As String, w As String) As Boolean
+    Friend Function IsNewerVersion(v As String, w As String) As Boolean
         Dim a() As String = Split(v, "."), b() As String = Split(w, ".")
         For i As Integer = 0 To Math.Max(a.Length, b.Length) - 1
             Dim x As Double = If(i < a.Length, Val(a(i)), -1), y As Double = If(i < b.Length, Val(b(i)), -1)
@@ -2792,7 +2792,7 @@ Module DeviceXml
         Dim servicePasswordAddr As UInt16
         Dim dil As UInt16
 
-        Dim reader As XmlTextReader
+        Dim reader As XmlTextReader = Nothing
         Try
             Using archive As ZipArchive = ZipFile.OpenRead(IniVar.mIniVar.ConfigDir & "\" & IniVar.mIniVar.DeviceName & "\" & IniVar.mIniVar.DeviceName & "-" & IniVar.mIniVar.PackageVersion & ".zip")
                 For Each entry As ZipArchiveEntry In archive.Entries
@@ -2846,6 +2846,8 @@ Module DeviceXml
             reader.Close()
             File.Delete(xmlFileName)
         Catch ex As Exception
+            If reader IsNot Nothing Then reader.Close()
+            If xmlFileName <> "" Then File.Delete(xmlFileName)
             If Not IsDBNull(readLevelDOId) Then readLevelDOId = 0
             If Not IsDBNull(passwordService) Then passwordService = ""
             If Not IsDBNull(passwordCliente) Then passwordCliente = ""

@@ -319,11 +319,11 @@ Public Class FirmwareUpdateDialog
             ComboBox1.Items.Add(fileNameParts)
             dashPos = InStr(fileNameParts, "-")
             If dashPos > 0 Then
-                fileVersion = String.Join(".", Mid(fileNameParts, dashPos + 1).Split("."c).Select(Function(p) p.PadLeft(10, "0"c)))
-                ' The text after the first dash, including ".zip", is compared as a string, each
-                ' dot-separated part padded with zeros so that 10 ranks above 9. Files without a
-                ' dash are listed but never preselected.
-                If fileVersion > highVersion Then
+                fileVersion = Mid(fileNameParts, dashPos + 1)
+                ' The text after the first dash, including ".zip", is compared as a version, part
+                ' by part as numbers, so 10 ranks above 9. Files without a dash are listed but never
+                ' preselected.
+                If IsNewerVersion(fileVersion, highVersion) Then
                     highVersion = fileVersion
                     highVersionNdx = itemNdx
                 End If

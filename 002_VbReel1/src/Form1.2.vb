@@ -522,34 +522,34 @@ Partial Public Class Form1
         nv = 0
         If System.IO.File.Exists(FileName) Then
             Using FileReader As New System.IO.StreamReader(FileName)
-            Dim count As Integer = 0
-            Dim myString As String()
-            Dim vId As UInt16
-            ' Each line is split on ';'. Field 3 is the variable id, field 4 its type name and
-            ' field 5 the value passed to ZALVOVIA_SetVarValue; the layout matches
-            ' SaveDeviceDataToFile.
-            While (FileReader.Peek() <> -1)
-                myString = Split(FileReader.ReadLine(), ";")
-                If (myString IsNot Nothing) Then
-                    If count = 0 Then
-                        'test device name
-                        If myString(0) <> mIniVar.DeviceName Then
-                            nv = -1
-                            Exit While
+                Dim count As Integer = 0
+                Dim myString As String()
+                Dim vId As UInt16
+                ' Each line is split on ';'. Field 3 is the variable id, field 4 its type name and
+                ' field 5 the value passed to ZALVOVIA_SetVarValue; the layout matches
+                ' SaveDeviceDataToFile.
+                While (FileReader.Peek() <> -1)
+                    myString = Split(FileReader.ReadLine(), ";")
+                    If (myString IsNot Nothing) Then
+                        If count = 0 Then
+                            'test device name
+                            If myString(0) <> mIniVar.DeviceName Then
+                                nv = -1
+                                Exit While
+                            End If
                         End If
-                    End If
-                    If UBound(myString) >= 5 AndAlso MyTryParseUInt16(myString(3), vId) Then
-                        ' Read-only variables are skipped, and nv counts only values the library
-                        ' accepted with a return of 1.
-                        If Not IsVarReadOnly(vId) Then
-                            If ZALVOVIA_SetVarValue(vId, XlatType(myString(4)), myString(5), 0) = 1 Then
-                                nv += 1
+                        If UBound(myString) >= 5 AndAlso MyTryParseUInt16(myString(3), vId) Then
+                            ' Read-only variables are skipped, and nv counts only values the library
+                            ' accepted with a return of 1.
+                            If Not IsVarReadOnly(vId) Then
+                                If ZALVOVIA_SetVarValue(vId, XlatType(myString(4)), myString(5), 0) = 1 Then
+                                    nv += 1
+                                End If
                             End If
                         End If
                     End If
-                End If
-                count += 1
-            End While
+                    count += 1
+                End While
             End Using
 
         End If
@@ -562,21 +562,21 @@ Partial Public Class Form1
         Try
             Using FileWriter As New System.IO.StreamWriter(FileName)
 
-            Dim mCat As String = ""
-            Dim mDsc As String = ""
-            Dim mSsc As String = ""
-            Dim mVi As String = ""
-            Dim mId As UInt16
-            Dim mTp As UInt16
-            Dim mRO As Boolean
+                Dim mCat As String = ""
+                Dim mDsc As String = ""
+                Dim mSsc As String = ""
+                Dim mVi As String = ""
+                Dim mId As UInt16
+                Dim mTp As UInt16
+                Dim mRO As Boolean
 
-            Dim index As Integer = 0
-            While GetVar(index, mSsc, mVi, mCat, mId, mTp, mDsc, mRO)
-                ' One line per variable: device name;mSsc;mVi;0x id;type;mDsc;R/O or R/W. For
-                ' example, id 26 is written as "0x1A".
-                FileWriter.WriteLine(mIniVar.DeviceName & ";" & mSsc & ";" & mVi & ";0x" & Hex(mId) & ";" & DeviceXml.TypeName(mTp) & ";" & mDsc & ";" & IIf(mRO, "R/O", "R/W"))
-                index += 1
-            End While
+                Dim index As Integer = 0
+                While GetVar(index, mSsc, mVi, mCat, mId, mTp, mDsc, mRO)
+                    ' One line per variable: device name;mSsc;mVi;0x id;type;mDsc;R/O or R/W. For
+                    ' example, id 26 is written as "0x1A".
+                    FileWriter.WriteLine(mIniVar.DeviceName & ";" & mSsc & ";" & mVi & ";0x" & Hex(mId) & ";" & DeviceXml.TypeName(mTp) & ";" & mDsc & ";" & IIf(mRO, "R/O", "R/W"))
+                    index += 1
+                End While
             End Using
             bSaved = True
             AutoCloseDialog.MsgBoxEx("Saved to " & FileName, MsgBoxStyle.Information, "Save Device Data", 3)

@@ -85,25 +85,25 @@ Partial Public Class Form1
     Private Sub SaveDeviceWorkspaceFile(FileName As String)
         Try
             Using sw As New StreamWriter(FileName)
-            sw.WriteLine("<workspace name=""" & System.Security.SecurityElement.Escape(Path.GetFileName(FileName)) & """>")
-            sw.Write("   <project")
-            sw.Write(" lib=""" & mIniVar.ProtocolType & """ id=""" & mIniVar.DeviceID & """")
-            sw.Write(" version=""" & mIniVar.DeviceFileVersion & """ name=""" & System.Security.SecurityElement.Escape(mIniVar.DeviceName) & """")
-            sw.Write(" DataModelFile=""" & mIniVar.DeviceFileName & """")
-            ' Port 3 is written as "COM3" and address 16 as "0x10".
-            sw.WriteLine(" port=""COM" & mIniVar.CommPort & """ baud=""" & mIniVar.BaudRate & """ address=""0x" & Hex(mIniVar.DeviceAddr) & """ />")
-            Dim ix As Integer = 0
-            Dim Vname As String = ""
-            Dim KeyVar As UShort = 0
-            Dim VarType As UShort = 0
-            Dim Vvalue As String = ""
-            Do While GetDataVar(ix, Vname, KeyVar, VarType, Vvalue)
-                ' The key is written as hex with a 0x prefix, so 26 becomes internalId="0x1A". The
-                ' loader passes this text to MyTryParseUInt16. Name and value are escaped as XML text.
-                sw.WriteLine("    <param name=""" & System.Security.SecurityElement.Escape(Vname) & """ internalId=""0x" & Hex(KeyVar) & """ type=""" & TypeName(VarType) & """ value=""" & System.Security.SecurityElement.Escape(Vvalue) & """ />")
-                ix += 1
-            Loop
-            sw.WriteLine("</workspace>")
+                sw.WriteLine("<workspace name=""" & System.Security.SecurityElement.Escape(Path.GetFileName(FileName)) & """>")
+                sw.Write("   <project")
+                sw.Write(" lib=""" & mIniVar.ProtocolType & """ id=""" & mIniVar.DeviceID & """")
+                sw.Write(" version=""" & mIniVar.DeviceFileVersion & """ name=""" & System.Security.SecurityElement.Escape(mIniVar.DeviceName) & """")
+                sw.Write(" DataModelFile=""" & mIniVar.DeviceFileName & """")
+                ' Port 3 is written as "COM3" and address 16 as "0x10".
+                sw.WriteLine(" port=""COM" & mIniVar.CommPort & """ baud=""" & mIniVar.BaudRate & """ address=""0x" & Hex(mIniVar.DeviceAddr) & """ />")
+                Dim ix As Integer = 0
+                Dim Vname As String = ""
+                Dim KeyVar As UShort = 0
+                Dim VarType As UShort = 0
+                Dim Vvalue As String = ""
+                Do While GetDataVar(ix, Vname, KeyVar, VarType, Vvalue)
+                    ' The key is written as hex with a 0x prefix, so 26 becomes internalId="0x1A". The
+                    ' loader passes this text to MyTryParseUInt16. Name and value are escaped as XML text.
+                    sw.WriteLine("    <param name=""" & System.Security.SecurityElement.Escape(Vname) & """ internalId=""0x" & Hex(KeyVar) & """ type=""" & TypeName(VarType) & """ value=""" & System.Security.SecurityElement.Escape(Vvalue) & """ />")
+                    ix += 1
+                Loop
+                sw.WriteLine("</workspace>")
             End Using
             ' The dirty flag is cleared only after the file is closed, so a write that throws
             ' leaves it set.
@@ -195,16 +195,16 @@ Partial Public Class Form1
             If SFD.ShowDialog = DialogResult.OK Then
                 Try
                     Using SW As New StreamWriter(SFD.FileName)
-                    j = dgv.ColumnCount
-                    For Each Row As DataGridViewRow In dgv.Rows
-                        s = ""
-                        For i = 0 To j - 1
-                            ' Cells are joined with ";". A cell with no value adds nothing between
-                            ' separators.
-                            s &= IIf(i > 0, ";", "") & Row.Cells(i).Value
+                        j = dgv.ColumnCount
+                        For Each Row As DataGridViewRow In dgv.Rows
+                            s = ""
+                            For i = 0 To j - 1
+                                ' Cells are joined with ";". A cell with no value adds nothing between
+                                ' separators.
+                                s &= IIf(i > 0, ";", "") & Row.Cells(i).Value
+                            Next
+                            SW.WriteLine(s)
                         Next
-                        SW.WriteLine(s)
-                    Next
                     End Using
                 Catch ex As Exception
                     ErrorBox2("Cannot write Alarms file", SFD.FileName)

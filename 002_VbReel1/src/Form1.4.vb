@@ -57,11 +57,11 @@ Partial Public Class Form1
             If (fileDlg.ShowDialog() = Windows.Forms.DialogResult.OK) Then
                 Try
                     Using objWr As New System.IO.StreamWriter(fileDlg.FileName)
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        ' Each row becomes "first;second" with no quoting, so a value that
-                        ' contains ";" splits into extra fields.
-                        objWr.WriteLine(row.Cells(0).Value & ";" & row.Cells(1).Value)
-                    Next
+                        For Each row As DataGridViewRow In DataGridView1.Rows
+                            ' Each row becomes "first;second" with no quoting, so a value that
+                            ' contains ";" splits into extra fields.
+                            objWr.WriteLine(row.Cells(0).Value & ";" & row.Cells(1).Value)
+                        Next
                     End Using
                     AutoCloseDialog.MsgBoxEx("Saved to " + fileDlg.FileName, MsgBoxStyle.Information, "Device Info", 3)
                 Catch ex As Exception

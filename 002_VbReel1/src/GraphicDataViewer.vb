@@ -1264,7 +1264,7 @@ Public Class GraphicDataViewer
 
         TotalLine = tr1.ReadLine
 
-        ' The next line must hold at least two ';' separators.
+        ' The next line must hold at least two ';' separators, the [CSV] marker after the second.
         i = InStr(TotalLine, ";")
 
         If (i > 0) Then
@@ -1275,7 +1275,7 @@ Public Class GraphicDataViewer
 
     If (i > 0) Then
       StrValue = Mid(TotalLine, i + 1)
-      If (UCase(StrValue) <> "[CSV]") Then
+      If (UCase(StrValue) = "[CSV]") Then
     Else
 
     ' non trovato

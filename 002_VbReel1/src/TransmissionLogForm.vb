@@ -96,7 +96,7 @@ Public Class TransmissionLogForm
         If sfdExportLog.ShowDialog = Windows.Forms.DialogResult.OK Then
             Try
                 Using sw As New System.IO.StreamWriter(sfdExportLog.FileName)
-                sw.WriteLine(TextBox1.Text)
+                    sw.WriteLine(TextBox1.Text)
                 End Using
                 MsgBoxEx("Saved to " & sfdExportLog.FileName, MsgBoxStyle.Information, "Log Data", 3)
             Catch ex As Exception

@@ -1416,7 +1416,7 @@ int ZALVOVIA_ExportTrackFile(char *file, char *header)
     csv_row(o, "Version");
     snprintf(row, sizeof row, "Period;%d;ms", period);
     csv_row(o, row);
-    csv_row(o, "Format;Decimal;.");
+    fputs("Format;CSV;[CSV]\r\n", o); /* unpadded: the rest after the second ';' is the marker */
     csv_row(o, "[Channels]");
     for (i = 0; i < n; i++) csv_row(o, dds[i]);
     csv_row(o, ";");

@@ -1,4 +1,4 @@
-Imports ClassServiceM.Module1
+Imports ClassServiceM.ZalvoviaLib
 Imports System.Runtime.InteropServices
 
 Public Class DataObjectDialog

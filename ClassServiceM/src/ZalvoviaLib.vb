@@ -3,7 +3,7 @@ Option Explicit On
 
 
 
-Public Module Module1
+Public Module ZalvoviaLib
     
     Public Enum ZALVOVIA_DATA_TYPE
         T_BOOL = 1
@@ -43,7 +43,7 @@ Public Module Module1
     Declare Function ZALVOVIA_EvalExpr Lib "rkplib.dll" (ByVal sExpr As String) As Integer
 
     ' The rest of the device library's calls, which the program (VbReel1) makes through this
-    ' module under the name ZalvoviaLib.
+    ' module.
     Declare Function GetCommPortList Lib "rkplib.dll" (ByVal sPortList As String) As Integer
     Declare Function ZALVOVIA_Open Lib "rkplib.dll" (ByVal sConnection As String) As Integer
     Declare Function ZALVOVIA_Close Lib "rkplib.dll" () As Integer

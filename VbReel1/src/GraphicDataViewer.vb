@@ -730,7 +730,7 @@ Public Class GraphicDataViewer
     ''' current dataset.
     ''' </summary>
     Private Sub ButtonExport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonExport.Click
-    Dim TrackNum As Integer = Module3.DataSetGetTrackNum
+    Dim TrackNum As Integer = DataloggerDataSet.DataSetGetTrackNum
     Dim TrackFileName As String = ""
     Dim i As Integer
 
@@ -741,7 +741,7 @@ Public Class GraphicDataViewer
 
         Dim track As TRACK_DESCR
         For i = 0 To TrackNum - 1
-            Module3.DataSetGetTrack(i, track)
+            DataloggerDataSet.DataSetGetTrack(i, track)
             TrackFileName &= IIf(i > 0, "|", "") & track.Name
         Next
         If (ZalvoviaLib.ZALVOVIA_CheckTrackFile(TrackFileName) = 0) Then
@@ -946,7 +946,7 @@ Public Class GraphicDataViewer
     ''' trace file.
     ''' </summary>
     Private Sub ButtonClear_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonClear.Click
-    If Module3.DataSetGetTrackNum = 0 Then Exit Sub
+    If DataloggerDataSet.DataSetGetTrackNum = 0 Then Exit Sub
 
     If (System.Windows.Forms.MessageBox.Show("Clearing graphics will delete track data file." & vbCr & "Do you want to continue?", "Clear", System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question)) <> System.Windows.Forms.DialogResult.Yes Then
             Exit Sub

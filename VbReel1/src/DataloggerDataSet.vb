@@ -5,7 +5,7 @@ Imports System.IO
 ''' loaded device definition) and the tracks chosen for logging (DataSet), kept in
 ''' UserConfigDir\&lt;device&gt;\current.dds as one "Name;0xADDR;Min;Max" line per track.
 ''' </summary>
-Public Module Module3
+Public Module DataloggerDataSet
 
     Public Structure TRACK_DESCR
         Dim Name As String

@@ -101,7 +101,7 @@ Public Class DataObjectDialog
         formInizialized = True
     End Sub
 
-    Private Sub DataObjectDialog_unLoad(sender As Object, e As EventArgs) Handles MyBase.Closing
+    Private Sub DataObjectDialog_Closing(sender As Object, e As EventArgs) Handles MyBase.Closing
         If formInizialized Then
 
             ' Both stopped first so that no retry or refresh tick can write the operator's values
@@ -236,7 +236,7 @@ Public Class DataObjectDialog
             SpeedReferenceBar.Value = SpeedReferenceBarValue
             SpeedReferenceTxt.Enabled = False
             SpeedReferenceTxt.Text = SpeedReferenceBar.Value
-            row("Value") = CStr("0.0")
+            row("Value") = "0.0"
             Exit Sub
         End If
 
@@ -395,7 +395,7 @@ Public Class DataObjectDialog
             TorqueReferenceBar.Value = TorqueReferenceBarValue
             TorqueReferenceTxt.Enabled = False
             TorqueReferenceTxt.Text = TorqueReferenceBar.Value
-            row("Value") = CStr("0.0")
+            row("Value") = "0.0"
             Exit Sub
         End If
 
@@ -683,7 +683,7 @@ Public Class DataObjectDialog
         Dim id As UShort = CUInt(row("ID"))
 
         ' Closing clears every command bit on the device.
-        ZALVOVIA_WriteValue(CUInt(row("ID")), XlatType(row("Type")), CStr(value))
+        ZALVOVIA_WriteValue(id, type, CStr(value))
     End Sub
 
     ' Status Buttons toggle
@@ -756,8 +756,6 @@ Public Class DataObjectDialog
         Dim type As UShort = XlatType(row("Type"))
         Dim id As UShort = CUInt(row("ID"))
 
-        Dim sAlarmText As String
-
         ' Get current alarm data
         sStatus = ZALVOVIA_ReadValue(id, type, sData)
         row("Value") = Trim0(sData)
@@ -799,8 +797,6 @@ Public Class DataObjectDialog
         Dim id As UShort = CUInt(row("ID"))
         Dim max As Integer = Math.Log(CUInt(row("MaxValue")) + 1, 2)
 
-        Dim sAlarmText As String
-
         ' Get current alarm data
         sStatus = ZALVOVIA_GetVarValue(id, type, sData)
         row("Value") = Trim0(sData)
@@ -838,8 +834,6 @@ Public Class DataObjectDialog
         Dim type As UShort = XlatType(row("Type"))
         Dim id As UShort = CUInt(row("ID"))
 
-        Dim sWarningText As String
-
         ' Get current warning data
         sStatus = ZALVOVIA_ReadValue(id, type, sData)
         row("Value") = Trim0(sData)
@@ -875,8 +869,6 @@ Public Class DataObjectDialog
         Dim type As UShort = XlatType(row("Type"))
         Dim id As UShort = CUInt(row("ID"))
         Dim max As Integer = Math.Log(CUInt(row("MaxValue")) + 1, 2)
-
-        Dim sWarningText As String
 
         ' Get current warning data
         sStatus = ZALVOVIA_GetVarValue(id, type, sData)

@@ -146,10 +146,9 @@ Public Module ZalvoviaLib
         initializedSupervisionComunication = True
     End Function
     Public Function deInitializedSupervisionComunication() As Boolean
-        Dim ret As Boolean = True
         ' Removes the list and start index from the most recent registration.
         ZALVOVIA_DeleteFromSupervisionCommunication(DOString, DOStartIndex)
-        deInitializedSupervisionComunication = ret
+        deInitializedSupervisionComunication = True
     End Function
 
     Public Function StringToDouble(ByRef v As String, ByVal n As Integer) As Double

@@ -2,7 +2,7 @@
  * rkplib.c - a stand-in for the device library rkplib.dll, with a simulated device.
  *
  * The real library talks to a drive over a serial link; it cannot be had. This replacement,
- * built as librkplib.so, gives the program the calls it makes (see shared/rkplib.md). The drive
+ * built as librkplib.so, gives the program the calls it makes. The drive
  * is simulated in memory from the text file named by the environment variable RKPLIB_DEVICE
  * ([device], [values], [waves], [stages], [pending], [history]); the file is re-read whenever it
  * changes on disk. What the library itself does - the variable table, expressions, number
@@ -719,13 +719,12 @@ int GetCommPortList(char *buf)
 int ZALVOVIA_Open(char *conn)
 {
     char tmp[128], list[sizeof D.ports], *at, *colon, *s, *t;
-    const char *e;
     int addr, known = 0;
     sync_device();
     snprintf(tmp, 128, "%s", conn ? conn : "");
     if (!(at = strrchr(tmp, '@')) || !(colon = strchr(tmp, ':'))) return 0;
     *at = *colon = 0;
-    if ((addr = parse_addr(at + 1, &e)) < 0 || atoi(colon + 1) <= 0) return 0;
+    if ((addr = parse_addr(at + 1, NULL)) < 0 || atoi(colon + 1) <= 0) return 0;
     memcpy(list, D.ports, sizeof list);
     for (s = list; (t = strsep(&s, "|"));) if (*trim(t) && !strcasecmp(trim(t), trim(tmp))) known = 1;
     if (!known) { note("Cannot open %s: no such port", trim(tmp)); return 0; }

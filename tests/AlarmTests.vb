@@ -17,7 +17,7 @@ Public Class AlarmTests
         Ui.Run(Sub()
                    Dim f As Form1 = StartProgram()
                    f.ActiveAlarmsToolStripMenuItem.PerformClick()
-                   Assert.Equal(3, f.TabControl1.SelectedIndex)
+                   Assert.Equal(eIdxActiveAlarmTab, f.TabControl1.SelectedIndex)
                    Dim g As DataGridView = f.DataGridViewA0
                    AssertInsideItsPage(g)
                    Assert.Equal({"105;Active;Alarm;F05 Fieldbus timeout;2024-05-14 09:12:40;;",
@@ -55,7 +55,7 @@ Public Class AlarmTests
         Ui.Run(Sub()
                    Dim f As Form1 = StartProgram()
                    f.AlarmHistoryToolStripMenuItem.PerformClick()
-                   Assert.Equal(4, f.TabControl1.SelectedIndex)
+                   Assert.Equal(eIdxAlarmHistTab, f.TabControl1.SelectedIndex)
                    AssertInsideItsPage(f.DataGridViewA1)
                    Assert.Equal("101;Cleared;Alarm;F01 Overcurrent;2024-05-10 14:22:10;2024-05-10 14:25:31;2024-05-10 14:25:31", DataTests.Rows(f.DataGridViewA1)(0))
                    Assert.Equal(3, f.DataGridViewA1.Rows.Count)

@@ -114,7 +114,7 @@ Public Class DataTests
 
                    SetDeviceLine("1009", "1009;8;5.0")
                    ' After the function ran, its address is in the write list too; the write runs no stage.
-                   Assert.Equal(1, ZalvoviaLib.ZALVOVIA_WriteValue(1200, 13, "1"))
+                   Assert.Equal(1, ZalvoviaLib.ZALVOVIA_WriteValue(1200, ZalvoviaLib.ZALVOVIA_DATA_TYPE.T_FUNCTION, "1"))
                    Pump(Function() DeviceValue(1203) = "0.412", 5, "the function stage")
                    Assert.Contains("1200;13;1", DeviceXml.BuildWriteVarList())
                    SetDeviceValue("1004", "9.0")

@@ -16,7 +16,7 @@ Public Class DateTimeTests
         Ui.Run(Sub()
                    Dim f As Form1 = StartProgram()
                    f.ToolStripViewDT.PerformClick()
-                   Assert.Equal(5, f.TabControl1.SelectedIndex)
+                   Assert.Equal(eIdxTimeDateTab, f.TabControl1.SelectedIndex)
                    AssertNow(f.DateTime2.Text)
                    Pump(Function() f.DateTime1.Text <> "", 1, "the current time")
                    Dim first As String = f.DateTime1.Text
@@ -53,9 +53,9 @@ Public Class DateTimeTests
                    Pump(Function() f.DateTime1.BackColor = normal, 4, "the colour to be restored")
 
                    ' Without a connection the write is refused.
-                   f.TabControl1.SelectedIndex = 1
+                   f.TabControl1.SelectedIndex = eIdxConnectionTab
                    f.TestConnButton.PerformClick()
-                   f.TabControl1.SelectedIndex = 5
+                   f.TabControl1.SelectedIndex = eIdxTimeDateTab
                    f.ButtonWriteDateTime.PerformClick()
                    Assert.Equal(Color.Red, f.DateTime1.BackColor)
                    Assert.Equal("", f.DateTime2.Text)

@@ -76,7 +76,7 @@ Public Class DeviceMenuTests
                    Assert.Equal(Color.Gray, advanced.ForeColor)
 
                    ShowMenu(f, "2")
-                   Assert.Equal(2, f.TabControl1.SelectedIndex)
+                   Assert.Equal(eIdxMenusTab, f.TabControl1.SelectedIndex)
                    Assert.Equal("2.2  Velocita minima", f.TabPage3.Controls("LBox" & Box(f, "2.2").Tag).Text)
                    Assert.Equal("rpm", f.TabPage3.Controls("UBox" & Box(f, "2.2").Tag).Text)
                    Dim mode As ComboBox = Box(f, "2.1")
@@ -262,11 +262,11 @@ Public Class DeviceMenuTests
                    SetDeviceValue("1102", "600")
                    Pump(Function() bus.Text = "600", 5, "the DC bus voltage to follow the device")
 
-                   f.TabControl1.SelectedIndex = 0
+                   f.TabControl1.SelectedIndex = eIdxInfoTab
                    SetDeviceValue("1102", "610")
                    Wait(2)
                    Assert.Equal("600", bus.Text)
-                   f.TabControl1.SelectedIndex = 2
+                   f.TabControl1.SelectedIndex = eIdxMenusTab
                    Pump(Function() bus.Text = "610", 5, "supervision to resume")
 
                    ShowMenu(f, "1")
@@ -339,10 +339,10 @@ Public Class DeviceMenuTests
                    Assert.Equal(DialogResult.Cancel, Fd.DialogResult)
 
                    ' Without a connection nothing opens.
-                   f.TabControl1.SelectedIndex = 1
+                   f.TabControl1.SelectedIndex = eIdxConnectionTab
                    f.TestConnButton.PerformClick()
                    Pump(Function() Not mIniVar.IsAlive, 5, "the link to go down")
-                   f.TabControl1.SelectedIndex = 2
+                   f.TabControl1.SelectedIndex = eIdxMenusTab
                    CType(Box(f, "4.4", "BBox"), Button).PerformClick()
                    Saw("No communication")
                    Assert.False(Dialogs.SeenText("UNEXPECTED"), String.Join(" / ", Dialogs.Seen))
@@ -357,7 +357,7 @@ Public Class DeviceMenuTests
                    Dim view As Button = Box(f, "1.1", "BBox")
                    Assert.Equal("View", view.Text)
                    view.PerformClick()
-                   Assert.Equal(5, f.TabControl1.SelectedIndex)
+                   Assert.Equal(eIdxTimeDateTab, f.TabControl1.SelectedIndex)
                    Assert.NotEqual("", f.DateTime2.Text)
                End Sub)
     End Sub

@@ -271,11 +271,6 @@ Public Module Sandbox
     End Sub
 
     ''' <summary>
-    ''' The program's start: Form1 comes up, connects to the simulated device as the settings say
-    ''' and, with data setup answered (read from the device), ends connected with the package's
-    ''' menus loaded. Lacking: addresses the device does not have (the read then lists them).
-    ''' </summary>
-    ''' <summary>
     ''' Sets a private field of a form, e.g. the workspace that the command line names (the test
     ''' runner's own command line must not count as the program's).
     ''' </summary>
@@ -283,6 +278,11 @@ Public Module Sandbox
         Target.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Target, Value)
     End Sub
 
+    ''' <summary>
+    ''' The program's start: Form1 comes up, connects to the simulated device as the settings say
+    ''' and, with data setup answered (read from the device), ends connected with the package's
+    ''' menus loaded. Lacking: addresses the device does not have (the read then lists them).
+    ''' </summary>
     Public Function StartProgram(Optional KnownDevice As Boolean = True, Optional AutoLoadFileName As String = "", Optional Lacking() As String = Nothing) As Form1
         Fresh(KnownDevice)
         For Each a As String In If(Lacking, {})

@@ -7,7 +7,7 @@ Public Class WorkspaceTests
     Private Const Setpoint As UShort = 1003
 
     Private Shared Sub Edit(Value As String)
-        ZalvoviaLib.ZALVOVIA_SetVarValue(Setpoint, 8, Value, 0)
+        ZalvoviaLib.ZALVOVIA_SetVarValue(Setpoint, ZalvoviaLib.ZALVOVIA_DATA_TYPE.T_FLOAT32, Value, 0)
     End Sub
 
     ' A workspace saved by the program, with Setpoint 1234.5 in the file.
@@ -26,7 +26,7 @@ Public Class WorkspaceTests
                    Dim f As Form1 = StartProgram()
                    Dim ws As String = Path.Combine(Root, "R&D's ws.xml"), name As String = "A&B <""1"">"
                    Edit("1200.0")
-                   ZalvoviaLib.ZALVOVIA_SetVarValue(1010, 11, name, 0)
+                   ZalvoviaLib.ZALVOVIA_SetVarValue(1010, ZalvoviaLib.ZALVOVIA_DATA_TYPE.T_STRING, name, 0)
                    Pump(Function() f.ToolStripModStatus1.Text = "Modified", 2, "Modified")
                    Dialogs.ChooseFile(ws)
                    f.SaveAsToolStripMenuItem.PerformClick()
@@ -41,7 +41,7 @@ Public Class WorkspaceTests
                    Assert.Contains("internalId=""0x3EB"" type=""Float32"" value=""1300.0""", File.ReadAllText(ws))
 
                    Edit("1.0")
-                   ZalvoviaLib.ZALVOVIA_SetVarValue(1010, 11, "x", 0)
+                   ZalvoviaLib.ZALVOVIA_SetVarValue(1010, ZalvoviaLib.ZALVOVIA_DATA_TYPE.T_STRING, "x", 0)
                    Dialogs.ChooseFile(ws)
                    AnswerDataSetup(FromWorkspace:=True)
                    f.OpenToolStripMenuItem.PerformClick()

@@ -542,16 +542,16 @@ Module DeviceXml
         Dim condParamID As String = ""
         Dim blockParamID As String = ""
         Dim dimParamID As String = ""
-        Dim DEnumID As String = ""
+        Dim dDimID As String = ""
         Dim s1 As String = ""
         Dim ddatatype As UInt16 = 0
-        Dim ddataindex As UInt16 = 0
+        Dim daddr As UInt16 = 0
         Dim dindex As UInt16 = 0
         Dim objEnumElementAttributes As String = ""
         Dim readOnly_d As Boolean = False
         Dim isMenuEnable As Boolean = False
-        Dim readOnly_v As Boolean = False
-        Dim readOnly_f As Boolean = False
+        Dim inWriteDependencies As Boolean = False
+        Dim inVisibilityDependencies As Boolean = False
         Dim isParamVisible As Boolean = False
         Dim isFunctionParam As Boolean = False
         Dim currOperator As String = ""
@@ -584,11 +584,11 @@ Module DeviceXml
                         Case "WriteDependencies"
                             currOperator = XlatCompType(reader.GetAttribute("DependencyLogic"))
                             blockValueForCurrentParam = ""
-                            readOnly_v = True
+                            inWriteDependencies = True
                         Case "VisibilityDependencies"
                             currOperator = XlatCompType(reader.GetAttribute("DependencyLogic"))
                             blockValueForCurrentParam = ""
-                            readOnly_f = True
+                            inVisibilityDependencies = True
                         Case "Language"
                             newrow = LanguageTable.NewRow
                             newrow("ID") = reader.GetAttribute("ID")
@@ -756,7 +756,7 @@ Module DeviceXml
                             End If
 
                         Case "DependencyRef"
-                            If readOnly_v Then
+                            If inWriteDependencies Then
                                 If Len(blockValueForCurrentParam) > 0 Then
                                     blockValueForCurrentParam &= currOperator
                                 End If
@@ -764,7 +764,7 @@ Module DeviceXml
                                 ' read. A Dependency element must come earlier in the file than
                                 ' any reference to it; an unknown ID yields "()".
                                 blockValueForCurrentParam &= "(" & GetDependencyExpr(reader.ReadElementContentAsString) & ")"
-                            ElseIf readOnly_f Then
+                            ElseIf inVisibilityDependencies Then
                                 If Len(blockValueForCurrentParam) > 0 Then
                                     blockValueForCurrentParam &= currOperator
                                 End If
@@ -784,7 +784,7 @@ Module DeviceXml
                             newrow("Level") = reader.Depth - 3
                             newrow("ParamID") = ""
                             newrow("Name") = reader.GetAttribute("Name")
-                            newrow("Address") = ddataindex
+                            newrow("Address") = daddr
                             newrow("DataType") = ddatatype
                             newrow("TextID") = reader.GetAttribute("TextIDRef")
                             newrow("ReadOnly") = False
@@ -797,7 +797,7 @@ Module DeviceXml
                             If isMenuEnable = False Or isFunctionParam Then Continue While
                             'ricerca dei MenuNode
                             blockParamID = reader.GetAttribute("ParameterIDRef")
-                            GetVarInfo(blockParamID, ddataindex, ddatatype, dindex, DEnumID) 'addr,type,index,dimID
+                            GetVarInfo(blockParamID, daddr, ddatatype, dindex, dDimID) 'addr,type,index,dimID
                             newrow = MenuTreeTable.NewRow
                             newrow("MenuID") = reader.GetAttribute("ID")
                             newrow("Number") = reader.GetAttribute("MenuNumber")
@@ -805,10 +805,10 @@ Module DeviceXml
                             newrow("Level") = reader.Depth - 3
                             newrow("ParamID") = blockParamID
                             newrow("Name") = reader.GetAttribute("Name")
-                            newrow("Address") = ddataindex
+                            newrow("Address") = daddr
                             newrow("DataType") = ddatatype
                             newrow("DataIndex") = dindex
-                            newrow("DimID0") = DEnumID
+                            newrow("DimID0") = dDimID
                             newrow("DimID1") = reader.GetAttribute("UnitSelectionRef") & ""
                             newrow("ConvID") = reader.GetAttribute("ConversionRef") & ""
                             newrow("MinValue") = reader.GetAttribute("MinValue")
@@ -832,14 +832,14 @@ Module DeviceXml
                                 ' Every parameter inside the Supervision section adds its address
                                 ' and a trailing "|", e.g. "12|15|". UpdateSupervisionData relies
                                 ' on that trailing separator to find each entry.
-                                SupervisionDOString &= CStr(CUInt(ddataindex)) & "|" 'gestione richiesta in base all'albero
+                                SupervisionDOString &= CStr(CUInt(daddr)) & "|" 'gestione richiesta in base all'albero
                             End If
 
                         Case "StringParameter"
                             isParamVisible = False
                             If isMenuEnable = False Or isFunctionParam Then Continue While
                             blockParamID = reader.GetAttribute("ParameterIDRef")
-                            GetVarInfo(blockParamID, ddataindex, ddatatype, dindex, DEnumID) 'addr,type,index,dimID
+                            GetVarInfo(blockParamID, daddr, ddatatype, dindex, dDimID) 'addr,type,index,dimID
                             newrow = MenuTreeTable.NewRow
                             newrow("MenuID") = reader.GetAttribute("ID")
                             newrow("Number") = reader.GetAttribute("MenuNumber")
@@ -847,7 +847,7 @@ Module DeviceXml
                             newrow("Level") = reader.Depth - 3
                             newrow("ParamID") = blockParamID
                             newrow("Name") = reader.GetAttribute("Name")
-                            newrow("Address") = ddataindex
+                            newrow("Address") = daddr
                             newrow("DataType") = ddatatype
                             newrow("DataIndex") = dindex
                             newrow("TextID") = reader.GetAttribute("TextIDRef")
@@ -857,14 +857,14 @@ Module DeviceXml
 
                             'gestione SupervisionDOString
                             If supervisionBlockStart Then
-                                SupervisionDOString &= CStr(CUInt(ddataindex)) & "|" 'gestione richiesta in base all'albero
+                                SupervisionDOString &= CStr(CUInt(daddr)) & "|" 'gestione richiesta in base all'albero
                             End If
 
                         Case "SelectionParameter"
                             isParamVisible = False
                             If isMenuEnable = False Or isFunctionParam Then Continue While
                             blockParamID = reader.GetAttribute("ParameterIDRef")
-                            GetVarInfo(blockParamID, ddataindex, ddatatype, dindex, DEnumID) 'addr,type,index,dimID
+                            GetVarInfo(blockParamID, daddr, ddatatype, dindex, dDimID) 'addr,type,index,dimID
                             newrow = MenuTreeTable.NewRow
                             newrow("MenuID") = reader.GetAttribute("ID")
                             newrow("Number") = reader.GetAttribute("MenuNumber")
@@ -872,7 +872,7 @@ Module DeviceXml
                             newrow("Level") = reader.Depth - 3
                             newrow("ParamID") = blockParamID
                             newrow("Name") = reader.GetAttribute("Name")
-                            newrow("Address") = ddataindex
+                            newrow("Address") = daddr
                             newrow("DataType") = ddatatype
                             newrow("DataIndex") = dindex
                             newrow("TextID") = reader.GetAttribute("TextIDRef")
@@ -885,7 +885,7 @@ Module DeviceXml
 
                             'gestione SupervisionDOString
                             If supervisionBlockStart Then
-                                SupervisionDOString &= CStr(CUInt(ddataindex)) & "|" 'gestione richiesta in base all'albero
+                                SupervisionDOString &= CStr(CUInt(daddr)) & "|" 'gestione richiesta in base all'albero
                             End If
 
                         Case "Function"
@@ -897,7 +897,7 @@ Module DeviceXml
                             ' The function address is the numeric text after the last dot of its
                             ' reference. Non-numeric text throws and ends the whole parse in the
                             ' Catch below.
-                            ddataindex = CType(Mid(blockParamID, InStrRev(blockParamID, ".") + 1), UInt16)
+                            daddr = CType(Mid(blockParamID, InStrRev(blockParamID, ".") + 1), UInt16)
                             ddatatype = DataObjectType.T_FUNCTION
                             newrow = MenuTreeTable.NewRow
                             newrow("MenuID") = reader.GetAttribute("ID")
@@ -906,7 +906,7 @@ Module DeviceXml
                             newrow("Level") = reader.Depth - 3
                             newrow("ParamID") = blockParamID
                             newrow("Name") = reader.GetAttribute("Name")
-                            newrow("Address") = ddataindex
+                            newrow("Address") = daddr
                             newrow("DataType") = ddatatype
                             newrow("DataIndex") = dindex
                             newrow("TextID") = reader.GetAttribute("TextIDRef")
@@ -937,7 +937,7 @@ Module DeviceXml
                                 newrow("WriteExpr") = blockValueForCurrentParam
                             End If
                             blockValueForCurrentParam = ""
-                            readOnly_v = False
+                            inWriteDependencies = False
                         Case "VisibilityDependencies"
                             If isParamVisible = True Then
                                 ' Each ListData entry is added ending in the one-character
@@ -955,7 +955,7 @@ Module DeviceXml
                                 End If
                             End If
                             blockValueForCurrentParam = ""
-                            readOnly_f = False
+                            inVisibilityDependencies = False
                         Case "Dependency"
                             ' Empty dependencies are not stored; GetDependencyExpr then returns ""
                             ' for them.
@@ -1017,15 +1017,15 @@ Module DeviceXml
     ''' </summary>
     Public Function ReadDeviceDefinitionTexts() As Boolean
         Dim newrow As DataRow
-        Dim section As String = ""
-        Dim section0 As String = ""
+        Dim langID As String = ""
+        Dim textID As String = ""
         Dim readingTexts As Boolean = False
 
         If Not System.IO.File.Exists(IniVar.mIniVar.XmlFileName) Then Return False
         InitTable(TextTable, "LangID;ID;Text;HelpText")
 
-        section = ""
-        section0 = ""
+        langID = ""
+        textID = ""
         readingTexts = False
 
         Using reader As XmlTextReader = New XmlTextReader(IniVar.mIniVar.XmlFileName)
@@ -1036,14 +1036,14 @@ Module DeviceXml
                         Case "Texts"
                             readingTexts = True
                         Case "Text"
-                            section0 = reader.GetAttribute("TextId")
+                            textID = reader.GetAttribute("TextId")
                         Case "LanguageText"
                             If readingTexts Then
-                                section = XlatLang(reader.GetAttribute("LanguageIDRef"))
-                                If section = IniVar.mIniVar.LanguageID Then
+                                langID = XlatLang(reader.GetAttribute("LanguageIDRef"))
+                                If langID = IniVar.mIniVar.LanguageID Then
                                     newrow = TextTable.NewRow
-                                    newrow("LangID") = section
-                                    newrow("ID") = section0
+                                    newrow("LangID") = langID
+                                    newrow("ID") = textID
                                     newrow("Text") = reader.GetAttribute("Text")
                                     newrow("HelpText") = reader.GetAttribute("HelpText")
                                     TextTable.Rows.Add(newrow)
@@ -1530,7 +1530,7 @@ Module DeviceXml
     ''' </summary>
     Public Function FormatParam(Param As DataRow) As Boolean
         'se List, il valore è un ordinale ENUM
-        Dim Addr As UInt16 = 0
+        Dim valueType As UInt16 = 0
         Dim text0 As String, v0 As String, v1 As String, ItemIndex As UInt16
         Dim row1 As DataRow
         Dim offset As Double = 0
@@ -1547,24 +1547,23 @@ Module DeviceXml
         Dim widthPV As UInt16
 
         text0 = Space(256)
-        ' Addr receives the value type from ZALVOVIA_GetVarValue, not an address. The checks below
-        ' compare it with type codes.
-        ZALVOVIA_GetVarValue(addrPV, Addr, text0)
+        ' ZALVOVIA_GetVarValue also returns the value's type code, in valueType.
+        ZALVOVIA_GetVarValue(addrPV, valueType, text0)
         v0 = Trim0(text0)
         v1 = v0
 
         ' DataIndex is the DataObjectTable position found by GetVarInfo while parsing.
         row1 = DataObjectTable.Rows(ItemIndex)
 
-        If Addr = DataObjectType.T_FLOAT32 Or Addr = DataObjectType.T_FLOAT64 Then
+        If valueType = DataObjectType.T_FLOAT32 Or valueType = DataObjectType.T_FLOAT64 Then
             ' A float without a unit is shown with only the menu node's additional decimals.
             If Not IsDBNull(Param("Decimals2")) Then DecimalsPW += Param("Decimals2")
             v1 = FormatDoubleS(ConvertToDouble(v1), DecimalsPW)
         End If
 
-        If IsIntegerType(Addr) Then
+        If IsIntegerType(valueType) Then
             If Not IsDBNull(Param("DisplayAs")) Then
-                widthPV = TypeSizeArray(Addr)
+                widthPV = TypeSizeArray(valueType)
                 Select Case Param![DisplayAs]
                     Case "Binary" : v1 = FormatInt(v1, widthPV, 2)
                     Case "Hexadecimal" : v1 = FormatInt(v1, widthPV, 16)
@@ -1719,7 +1718,7 @@ Module DeviceXml
                     ' Decimals apply only to float values: the unit's decimals plus the menu
                     ' node's additional ones. Only the unit's part is stored in Decimals, because
                     ' IsValidEntry adds Decimals2 itself.
-                    If Addr = DataObjectType.T_FLOAT32 Or Addr = DataObjectType.T_FLOAT64 Then
+                    If valueType = DataObjectType.T_FLOAT32 Or valueType = DataObjectType.T_FLOAT64 Then
                         If Not IsDBNull(row2("Decimals")) Then
                             DecimalsTM = row2("Decimals")
                         End If
@@ -2041,8 +2040,8 @@ Module DeviceXml
     Private Sub OnSelectedIndexChanged(sender As Object, e As EventArgs)
         ' Set while code resets SelectedIndex itself, so the resulting event is ignored instead of
         ' writing again.
-        Static [readOnly] As Boolean = False
-        If [readOnly] Then [readOnly] = False : Return
+        Static resettingIndex As Boolean = False
+        If resettingIndex Then resettingIndex = False : Return
 
         Dim ctrl As ComboBox = CType(sender, ComboBox)
         Dim Row As DataRow = MenuTreeTable.Rows(CType(ctrl.Tag, Integer))
@@ -2051,7 +2050,7 @@ Module DeviceXml
         Dim ConfigJbsV1 As String = ctrl.Text
         Dim ConfigJbsV2 As String = ""
         Dim clr As Color
-        Dim readExpr As String = Row!WriteExpr & ""
+        Dim writeExpr As String = Row!WriteExpr & ""
         Dim visExpr As String = Row!VisExpr & ""
         Dim result As Integer
         Dim ops() As String
@@ -2089,10 +2088,10 @@ Module DeviceXml
             k += 1
         Next
 
-        If (Len(readExpr) > 0 AndAlso ZALVOVIA_EvalExprOnline(readExpr) = 0) Or (Len(visExpr) > 0 AndAlso ZALVOVIA_EvalExprOnline(visExpr) = 0) Then
-            [readOnly] = True
+        If (Len(writeExpr) > 0 AndAlso ZALVOVIA_EvalExprOnline(writeExpr) = 0) Or (Len(visExpr) > 0 AndAlso ZALVOVIA_EvalExprOnline(visExpr) = 0) Then
+            resettingIndex = True
             ctrl.SelectedIndex = ii
-            [readOnly] = False
+            resettingIndex = False
             ErrorBox2("Cannot modify parameter value", "at this time")
             SuspendSupervisionData()
             SetCurrentScrollPosition()
@@ -2108,9 +2107,9 @@ Module DeviceXml
         Dim ret As Integer = ZALVOVIA_WriteValue(ConfigJbsAddr, DataObjectType.T_ENUM, ConfigJbsV2)
         If ret = 0 Then
 
-            [readOnly] = True
+            resettingIndex = True
             ctrl.SelectedIndex = ii
-            [readOnly] = False
+            resettingIndex = False
 
             ErrorBox2("Cannot write value", "at address 0x" & Hex(ConfigJbsAddr))
             clr = Color.Red

@@ -1297,7 +1297,7 @@ Module DeviceXml
             .Location = New Point(0 + ix, mYPos)
             .TextAlign = ContentAlignment.MiddleLeft
             .Text = c("Number") & "  " & XlatText(c("TextID"))
-            .BackColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(89, Byte), Integer), CType(CType(166, Byte), Integer))
+            .BackColor = System.Drawing.Color.FromArgb(25, 89, 166)
             .ForeColor = Color.White
             .Font = mbFont
             .Tag = index
@@ -1542,7 +1542,6 @@ Module DeviceXml
         Dim maxConvParamID As String = ""
 
         Dim addrPV As UInt16 = Param("Address")
-        Dim ptype As UInt16 = Param("DataType")
         ItemIndex = Param("DataIndex")
         Dim widthPV As UInt16
 
@@ -1775,9 +1774,9 @@ Module DeviceXml
         If LCase(s2) = "app" Then
             Select Case s1
                 Case "showTime"
-                    Form1.TabControl1.SelectedIndex = 5
+                    Form1.TabControl1.SelectedIndex = eIdxTimeDateTab
                 Case "showDate"
-                    Form1.TabControl1.SelectedIndex = 5
+                    Form1.TabControl1.SelectedIndex = eIdxTimeDateTab
                 Case "showDIN"
                     ErrorBox("DIN: Not yet implemented")
                 Case "showDOUT"
@@ -1790,16 +1789,14 @@ Module DeviceXml
     Private Sub OnExecFunc(sender As Object, e As EventArgs)
         Dim btn As Button = CType(sender, Button)
         Dim addr As UInt16
-        Dim functionAddr As UInt16
 
         ' Supervision stays paused while the dialog is open. Afterwards, visibility and the panel
         ' are refreshed because the function may have changed values.
         SuspendSupervisionData()
         If IniVar.mIniVar.IsAlive Then
             addr = MenuTreeTable.Rows(btn.Tag)!Address
-            functionAddr = addr
             Dim mFunctionDialog As New FunctionDialog
-            mFunctionDialog.FunctionAddr = functionAddr
+            mFunctionDialog.FunctionAddr = addr
             mFunctionDialog.ShowDialog()
             'rileggi stato VarList
             UpdateMenuTreeVisibility()
@@ -2238,7 +2235,6 @@ Module DeviceXml
         Dim hitJ As Boolean
         Dim decimals As Integer = 0
 
-        Dim addrPV As UInt16 = Param("Address")
         Dim ptype As UInt16 = Param("DataType")
 
         minValue = 0 : maxValue = 0
@@ -2280,15 +2276,15 @@ Module DeviceXml
 
         ' Type codes follow TypeNameArray: 2, 4 and 6 are signed integers, 8 and 9 are floats, 10
         ' is Enum, and 2 to 10 are numeric.
-        If (ptype = 2) Or (ptype = 4) Or (ptype = 6) Or (ptype = 8) Or (ptype = 9) Then
+        If (ptype = DataObjectType.T_INT8) Or (ptype = DataObjectType.T_INT16) Or (ptype = DataObjectType.T_INT32) Or (ptype = DataObjectType.T_FLOAT32) Or (ptype = DataObjectType.T_FLOAT64) Then
             isSigned = True
         End If
 
-        If (ptype >= 2) And (ptype <= 10) Then
+        If (ptype >= DataObjectType.T_INT8) And (ptype <= DataObjectType.T_ENUM) Then
             isNumber = True
         End If
 
-        If (ptype = 8) Or (ptype = 9) Then
+        If (ptype = DataObjectType.T_FLOAT32) Or (ptype = DataObjectType.T_FLOAT64) Then
             isFloat = True
         End If
 
@@ -2623,7 +2619,7 @@ Module DeviceXml
         i2 = IsNumericChar(v2)
 
         'Test for Enum type (Select/Work)
-        If t = 10 Then
+        If t = DataObjectType.T_ENUM Then
             If Not i1 And Not i2 Then
                 Return (v1 = v2) 'entrambe enum, compare string
             Else
@@ -2760,7 +2756,7 @@ Module DeviceXml
 
         End Try
 
-        If Form1.TabControl1.SelectedIndex <> 2 Then
+        If Form1.TabControl1.SelectedIndex <> eIdxMenusTab Then
             Return False
         Else
             If InStr(BaseId, SupervisionMenuIndex) = 1 Or InStr(SupervisionMenuIndex, BaseId) = 1 Then

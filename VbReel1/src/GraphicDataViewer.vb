@@ -422,13 +422,12 @@ Public Class GraphicDataViewer
 
             If (ComboMode.SelectedIndex = 1 And updatePeriodDO <> 0) Then
                 Dim PageNum As Long
-                Dim Scroll As HScrollBar = HScrollBar1
 
                 ' In history mode the file is re-paged with one window of samples per page, e.g.
                 ' 11 s at 100 ms = 110 samples. The returned page count bounds the scroll bar, and
                 ' the current position is redrawn.
                 PageNum = ZalvoviaLib.ZALVOVIA_SetDataFilePage(-1, mSecsPerPageX * (1000 / updatePeriodDO), mTracksNum)
-                With Scroll
+                With HScrollBar1
                     .LargeChange = mSecsPerPageX * 1000 / updatePeriodDO
                     .SmallChange = 1000 / updatePeriodDO
                     .Maximum = PageNum
@@ -666,13 +665,12 @@ Public Class GraphicDataViewer
         Else
 
             Dim PageNum As Long
-            Dim Scroll As HScrollBar = HScrollBar1
 
             If (mTracksNum > 0 And updatePeriodDO <> 0) Then
                 ZalvoviaLib.ZALVOVIA_SetDataSource(1)
                 PageNum = ZalvoviaLib.ZALVOVIA_SetDataFilePage(-1, mSecsPerPageX * (1000 / updatePeriodDO), mTracksNum)
 
-                With Scroll
+                With HScrollBar1
                     ' The scroll value counts samples: a large step is one window and a small step
                     ' one second, e.g. 110 and 10 at 100 ms.
                     .LargeChange = mSecsPerPageX * 1000 / updatePeriodDO
@@ -751,7 +749,6 @@ Public Class GraphicDataViewer
 
         If (TrackNum > 0) Then
             Dim SaveFileDialog1 As New SaveFileDialog()
-            Dim VersionInfoFileN As String = IniVar.mIniVar.ConfigDir + "\FileVersion.ini"
 
             Dim deviceSwVers As String = ""
             Dim DeviceInfoHeader As String = ""
@@ -815,13 +812,11 @@ Public Class GraphicDataViewer
 
                 If System.IO.File.Exists(OriginalDdsFileName) Then
 
-                    ' CsvDdsFileName holds the text of the device's current.dds and
-                    ' OriginalDdsFileName_text the imported header. Any difference anywhere in the
-                    ' text counts as a different dataset.
-                    Dim CsvDdsFileName As String = System.IO.File.ReadAllText(OriginalDdsFileName)
-                    Dim OriginalDdsFileName_text As String = System.IO.File.ReadAllText(CsvImportHeaderFile)
+                    ' Any difference anywhere in the text counts as a different dataset.
+                    Dim OriginalDdsText As String = System.IO.File.ReadAllText(OriginalDdsFileName)
+                    Dim CsvImportHeaderText As String = System.IO.File.ReadAllText(CsvImportHeaderFile)
 
-                    If (CsvDdsFileName <> OriginalDdsFileName_text) Then
+                    If (OriginalDdsText <> CsvImportHeaderText) Then
                         If System.Windows.Forms.MessageBox.Show("A Trace File for a different DataSet was found on disk." + Chr(13) + "If you click Yes, the Trace File will be overwritten." + Chr(13) + "Do you want To proceed ?", "New DataSet", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                             writeDSDDS = True
                         Else
@@ -1012,16 +1007,16 @@ Public Class GraphicDataViewer
     ''' only when a data point of the selected track is hit; combo index n matches series "Sn".
     ''' </summary>
     Private Sub Chart1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Chart1.MouseMove
-    Dim mmm As Point = New Point(e.X, e.Y)
-    Dim axis As DataVisualization.Charting.ChartArea
+    Dim mousePoint As Point = New Point(e.X, e.Y)
+    Dim area As DataVisualization.Charting.ChartArea
 
         If ComboCursor.SelectedIndex > 0 Then
-        axis = Chart1.ChartAreas(0)
+        area = Chart1.ChartAreas(0)
         Dim result = Chart1.HitTest(e.X, e.Y)
 
             If (result.ChartElementType = DataVisualization.Charting.ChartElementType.DataPoint) Or (result.ChartElementType = DataVisualization.Charting.ChartElementType.PlottingArea) Then
-                axis.CursorX.SetCursorPixelPosition(mmm, False)
-                axis.CursorY.SetCursorPixelPosition(mmm, False)
+                area.CursorX.SetCursorPixelPosition(mousePoint, False)
+                area.CursorY.SetCursorPixelPosition(mousePoint, False)
                 If (result.ChartElementType = System.Windows.Forms.DataVisualization.Charting.ChartElementType.DataPoint) Then
                     Dim iTrk As Integer = ComboCursor.SelectedIndex
                     If (result.Series.Name = "S" + CStr(iTrk)) Then

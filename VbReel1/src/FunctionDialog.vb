@@ -69,7 +69,6 @@ Public Class FunctionDialog
         Dim fields As String()
         Dim content As String
         Dim row As DataRow
-        Dim cnt As Integer
 
         comboBox = CType(GroupBox1.Controls("EBox" & CStr(i)), ComboBox)
         row = ParamTable.Rows(i)
@@ -77,17 +76,15 @@ Public Class FunctionDialog
 
         entries = Split(CStr(row("ListData")), "\")
         content = comboBox.Text
-        cnt = 0
         For Each entry As String In entries
             fields = Split(entry, ";")
             If content = DeviceXml.XlatText(fields(1)) Then
                 text = fields(0)
                 Exit For
             End If
-            cnt = cnt + 1
         Next
 
-        result = ZALVOVIA_WriteValue(addr, 10, text)
+        result = ZALVOVIA_WriteValue(addr, DataObjectType.T_ENUM, text)
         If result = 0 Then
             Timer1.Enabled = False
             ServiceFunctions.ErrorBox2("Cannot write value", "at address 0x" & Hex(addr))
@@ -154,30 +151,30 @@ Public Class FunctionDialog
         mFncName = ""
         Dim r As XmlTextReader
         Dim funcId As String
-        Dim stageId As String
+        Dim direction As String
         Dim idx As String
         Dim varName As String
         Dim str As String = ""
-        stageId = ""
+        direction = ""
         idx = ""
         varName = ""
         Dim varAddr As UInt16
         Dim varDataType As UInt16
         Dim varDataIndex As UInt16
-        Dim txtIDRef As String = ""
+        Dim varDimID As String = ""
         varAddr = 0
         varDataType = 0
         varDataIndex = 0
         Dim varList As String = ""
-        Dim ordinalRef As String = ""
+        Dim currOperator As String = ""
         Dim a As Integer
         Dim currentRowIndex As Integer = 0
-        Dim runTimeEntry As Boolean = False
+        Dim functionFound As Boolean = False
         Dim insideMenu As Boolean = False
         Dim currentMenuIsFunction As Boolean = False
         Dim insideWriteDependency As Boolean = False
         Dim insideVisibilityDependency As Boolean = False
-        Dim visibility As Boolean = False
+        Dim insideEnumerationElement As Boolean = False
 
         Try
             r = New XmlTextReader(IniVar.mIniVar.XmlFileName)
@@ -197,7 +194,7 @@ Public Class FunctionDialog
                                     If Convert.ToUInt16(Mid(funcId, a + 1)) = mFncAddr Then
                                         currentMenuIsFunction = True
                                         mFncName = DeviceXml.XlatText(r.GetAttribute("TextIDRef"))
-                                        runTimeEntry = True
+                                        functionFound = True
                                     End If
                                 End If
                             End If
@@ -210,21 +207,21 @@ Public Class FunctionDialog
                                 If idx > mStageMax Then mStageMax = idx
                             End If
                         Case "FunctionParameter"
-                            visibility = False
+                            insideEnumerationElement = False
                             If currentMenuIsFunction Then
                                 ' Direction is stored as "Dir" and later compared with "IN" and
                                 ' "OUT".
-                                stageId = r.GetAttribute("Direction")
+                                direction = r.GetAttribute("Direction")
                             End If
                         Case "WriteDependencies"
                             If currentMenuIsFunction Then
-                                ordinalRef = DeviceXml.XlatCompType(r.GetAttribute("DependencyLogic"))
+                                currOperator = DeviceXml.XlatCompType(r.GetAttribute("DependencyLogic"))
                                 str = ""
                                 insideWriteDependency = True
                             End If
                         Case "VisibilityDependencies"
                             If currentMenuIsFunction Then
-                                ordinalRef = DeviceXml.XlatCompType(r.GetAttribute("DependencyLogic"))
+                                currOperator = DeviceXml.XlatCompType(r.GetAttribute("DependencyLogic"))
                                 str = ""
                                 insideVisibilityDependency = True
                             End If
@@ -235,7 +232,7 @@ Public Class FunctionDialog
                                 varName = "Info" & CStr(currentRowIndex)
                                 Dim row As Data.DataRow = ParamTable.NewRow
                                 row("StageID") = idx
-                                row("Dir") = stageId
+                                row("Dir") = direction
                                 row("ParamID") = varName
                                 row("Number") = r.GetAttribute("MenuNumber")
                                 row("Name") = r.GetAttribute("Name")
@@ -252,12 +249,12 @@ Public Class FunctionDialog
                         Case "NumeralParameter"
                             If currentMenuIsFunction Then
                                 varName = r.GetAttribute("ParameterIDRef")
-                                DeviceXml.GetVarInfo(varName, varAddr, varDataType, varDataIndex, txtIDRef)
+                                DeviceXml.GetVarInfo(varName, varAddr, varDataType, varDataIndex, varDimID)
 
                                 Dim row As Data.DataRow = ParamTable.NewRow
                                 row("StageID") = idx
                                 row("Number") = r.GetAttribute("MenuNumber")
-                                row("Dir") = stageId
+                                row("Dir") = direction
                                 row("Type") = "Text"
                                 row("Level") = 0
                                 row("ParamID") = varName
@@ -265,7 +262,7 @@ Public Class FunctionDialog
                                 row("Address") = varAddr
                                 row("DataType") = varDataType
                                 row("DataIndex") = varDataIndex
-                                row("DimID0") = txtIDRef
+                                row("DimID0") = varDimID
                                 row("DimID1") = r.GetAttribute("UnitSelectionRef") & ""
                                 row("ConvID") = r.GetAttribute("ConversionRef") & ""
                                 row("MinValue") = r.GetAttribute("MinValue")
@@ -278,11 +275,11 @@ Public Class FunctionDialog
                         Case "StringParameter"
                             If currentMenuIsFunction Then
                                 varName = r.GetAttribute("ParameterIDRef")
-                                DeviceXml.GetVarInfo(varName, varAddr, varDataType, varDataIndex, txtIDRef)
+                                DeviceXml.GetVarInfo(varName, varAddr, varDataType, varDataIndex, varDimID)
 
                                 Dim row As Data.DataRow = ParamTable.NewRow
                                 row("StageID") = idx
-                                row("Dir") = stageId
+                                row("Dir") = direction
                                 row("Number") = r.GetAttribute("MenuNumber")
                                 row("Type") = "Text"
                                 row("Level") = 0
@@ -299,11 +296,11 @@ Public Class FunctionDialog
                         Case "SelectionParameter"
                             If currentMenuIsFunction Then
                                 varName = r.GetAttribute("ParameterIDRef")
-                                DeviceXml.GetVarInfo(varName, varAddr, varDataType, varDataIndex, txtIDRef)
+                                DeviceXml.GetVarInfo(varName, varAddr, varDataType, varDataIndex, varDimID)
 
                                 Dim row As Data.DataRow = ParamTable.NewRow
                                 row("StageID") = idx
-                                row("Dir") = stageId
+                                row("Dir") = direction
                                 row("Number") = r.GetAttribute("MenuNumber")
                                 row("Type") = "List"
                                 row("Level") = 0
@@ -319,7 +316,7 @@ Public Class FunctionDialog
                             End If
                         Case "EnumerationElementNode"
                             If currentMenuIsFunction Then
-                                visibility = True
+                                insideEnumerationElement = True
                                 ' Each entry is "ordinal;TextIDRef;visibility expression", and
                                 ' entries are joined with "\". The trailing "1" is the default
                                 ' expression, which a nested VisibilityDependencies element
@@ -339,7 +336,7 @@ Public Class FunctionDialog
                             If currentMenuIsFunction Then
                                 If insideWriteDependency Then
                                     If Len(str) > 0 Then
-                                        str = str & ordinalRef
+                                        str = str & currOperator
                                     End If
                                     ' Write dependencies are parenthesized and joined with the
                                     ' DependencyLogic operator, e.g. "(e1)op(e2)". Visibility
@@ -347,7 +344,7 @@ Public Class FunctionDialog
                                     str = str & "(" & DeviceXml.GetDependencyExpr(r.ReadElementContentAsString()) & ")"
                                 ElseIf insideVisibilityDependency Then
                                     If Len(str) > 0 Then
-                                        str = str & ordinalRef
+                                        str = str & currOperator
                                     End If
                                     str = str & (DeviceXml.GetDependencyExpr(r.ReadElementContentAsString()))
                                 End If
@@ -366,7 +363,7 @@ Public Class FunctionDialog
                                 Exit While
                             End If
                         Case "EnumerationElementNode"
-                            visibility = False
+                            insideEnumerationElement = False
                         Case "WriteDependencies"
                             If currentMenuIsFunction Then
                                 If Len(varName) > 0 Then
@@ -378,7 +375,7 @@ Public Class FunctionDialog
                             insideWriteDependency = False
 
                         Case "VisibilityDependencies"
-                            If visibility Then
+                            If insideEnumerationElement Then
                                 ' Inside an enumeration element, this drops the default "1" and
                                 ' appends the expression. For example, "3;T;1" becomes "3;T;" &
                                 ' str, which NewListParam evaluates to show or hide that entry.
@@ -413,7 +410,7 @@ Public Class FunctionDialog
             ServiceFunctions.ErrorBox2("Unexpected Exception", ex.Message)
         End Try
 
-        Return runTimeEntry
+        Return functionFound
 
     End Function
 
@@ -675,7 +672,7 @@ Public Class FunctionDialog
         ' Stage 1 is always started, even without input values.
         If nElem > 0 Or mStageID = 1 Then
             Me.Cursor = Cursors.WaitCursor
-            If ZALVOVIA_WriteValue(mFncAddr, 13, CStr(mStageID)) <> 1 Then
+            If ZALVOVIA_WriteValue(mFncAddr, DataObjectType.T_FUNCTION, CStr(mStageID)) <> 1 Then
                 mErrMsg = "Cannot Write Function Stage"
                 mErrFlag = True
             End If

@@ -158,7 +158,6 @@ Public Class FirmwareUpdateDialog
                                         ' saved entry, tempFileNum - 1 is -1.
                                         With tempFileArray(tempFileNum - 1)
                                             MyTryParseUInt16(xmlreader.GetAttribute("internalId"), devVerID)
-                                            Dim devVerType = DeviceXml.XlatType(xmlreader.GetAttribute("dataType"))
                                             .DeviceVersion = "---"
                                             devVer = Space$(256)
                                             ' The buffer is used only when the read returns 1;
@@ -265,7 +264,7 @@ Public Class FirmwareUpdateDialog
                                 deviceVersion = 0
                             End Try
 
-                            DataGridView1.Rows.Add(.ModuleType, .FileType, .FileName, .FileVersion, .DeviceVersion, CBool(fileVersion <> deviceVersion))
+                            DataGridView1.Rows.Add(.ModuleType, .FileType, .FileName, .FileVersion, .DeviceVersion, fileVersion <> deviceVersion)
 
                             ' mFileArray is filled in the same order as the grid rows, so grid row
                             ' N and mFileArray(N) describe the same file. SelectItems, the cell
@@ -292,7 +291,7 @@ Public Class FirmwareUpdateDialog
                                 deviceVersion = 0
                             End Try
 
-                            DataGridView1.Rows.Add(.ModuleType, .FileType, .FileName, .FileVersion, .DeviceVersion, CBool(fileVersion <> deviceVersion))
+                            DataGridView1.Rows.Add(.ModuleType, .FileType, .FileName, .FileVersion, .DeviceVersion, fileVersion <> deviceVersion)
 
                             mFileArray(mFileNum) = tempFileArray(i)
                             mFileNum += 1
@@ -305,7 +304,7 @@ Public Class FirmwareUpdateDialog
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub ScanFirmwarePackage()
-        Dim fileNameParts As String
+        Dim zipName As String
         Dim fileVersion As String
         Dim highVersion = ""
         Dim highVersionNdx = -1
@@ -315,11 +314,11 @@ Public Class FirmwareUpdateDialog
         Dim files() As String = Directory.GetFiles(IniVar.mIniVar.ConfigDir + "\" + IniVar.mIniVar.DeviceName, "*.zip", SearchOption.TopDirectoryOnly)
         ' For each file, add the filename to the combobox
         For Each file As String In files
-            fileNameParts = Path.GetFileName(file)
-            ComboBox1.Items.Add(fileNameParts)
-            dashPos = InStr(fileNameParts, "-")
+            zipName = Path.GetFileName(file)
+            ComboBox1.Items.Add(zipName)
+            dashPos = InStr(zipName, "-")
             If dashPos > 0 Then
-                fileVersion = Mid(fileNameParts, dashPos + 1)
+                fileVersion = Mid(zipName, dashPos + 1)
                 ' The text after the first dash, including ".zip", is compared as a version, part
                 ' by part as numbers, so 10 ranks above 9. Files without a dash are listed but never
                 ' preselected.

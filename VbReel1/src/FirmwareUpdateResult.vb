@@ -43,13 +43,13 @@ Public Class FirmwareUpdateResult
     Private foundModulesID As Integer
 
     Private Sub FirmwareUpdateResult_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim FolderName As String
+        Dim zipName As String
 
         DataGridView1.Rows.Clear()
         ' Setting SelectedIndex to 0 raises SelectedIndexChanged, which loads the package, so the
         ' item must be added first.
-        FolderName = Form1.getDownloadedZip()
-        ComboBox1.Items.Add(FolderName)
+        zipName = Form1.getDownloadedZip()
+        ComboBox1.Items.Add(zipName)
         ComboBox1.SelectedIndex = 0
 
     End Sub
@@ -62,20 +62,19 @@ Public Class FirmwareUpdateResult
     Private Sub ReadFirmwareConfigFile(ByVal FileName As String)
         Dim myReader As XmlTextReader
         Dim s As String
-        Dim tempStr2 As String
+        Dim buffer As String
         Dim tempStr As String
         Dim tempXlType As UInt16
         Dim PType As String = "Unknown"
         Dim moduleMask As Integer = 0
         Dim devIdValue As UInt16
         Dim devIdType As UInt16
-        Dim currentIndex As Integer
-        Dim WorkString As String
+        Dim mapEntryCount As Integer
 
         myReader = New XmlTextReader(FileName)
         ' No resolver, so external DTDs and entities are not fetched while parsing.
         myReader.XmlResolver = Nothing
-        currentIndex = 0
+        mapEntryCount = 0
 
 
         Me.tempFileNum = 0
@@ -94,7 +93,7 @@ Public Class FirmwareUpdateResult
 
                             ' Reset per file so that only the first matching DeviceContentMapEntry
                             ' after it replaces the file name.
-                            currentIndex = 0
+                            mapEntryCount = 0
 
                             With tempFileArray(Me.tempFileNum)
                                 .FileName = myReader.GetAttribute("name")
@@ -123,10 +122,10 @@ Public Class FirmwareUpdateResult
 
                                 ' Space(256) gives the read a 256-character buffer, which Trim0
                                 ' then trims.
-                                tempStr2 = Space(256)
-                                If ZALVOVIA_ReadValue(devIdValue, devIdType, tempStr2) = 1 Then
+                                buffer = Space(256)
+                                If ZALVOVIA_ReadValue(devIdValue, devIdType, buffer) = 1 Then
 
-                                    tempStr = Trim0(tempStr2)
+                                    tempStr = Trim0(buffer)
 
                                     .DeviceVersion = tempStr
 
@@ -140,10 +139,10 @@ Public Class FirmwareUpdateResult
 
                                 .MappingId = "---"
 
-                                tempStr2 = Space(256)
-                                If ZALVOVIA_ReadValue(devIdValue, devIdType, tempStr2) = 1 Then
+                                buffer = Space(256)
+                                If ZALVOVIA_ReadValue(devIdValue, devIdType, buffer) = 1 Then
 
-                                    tempStr = Trim0(tempStr2)
+                                    tempStr = Trim0(buffer)
 
                                     ' Types 11, 7 and 10 are stored as read, and type 8 goes
                                     ' through TrimDecimalPoint; any other type leaves "---".
@@ -168,11 +167,11 @@ Public Class FirmwareUpdateResult
                     Case "DeviceContentMapEntry"
                         s = myReader.GetAttribute("DevContent")
                         ' DevContent is compared with the file's MappingId, ignoring case.
-                        If (currentIndex = 0) AndAlso (String.Compare(s, tempFileArray(Me.tempFileNum - 1).MappingId, True) = 0) Then
+                        If (mapEntryCount = 0) AndAlso (String.Compare(s, tempFileArray(Me.tempFileNum - 1).MappingId, True) = 0) Then
 
                             tempFileArray(Me.tempFileNum - 1).FileName = myReader.GetAttribute("FileName")
 
-                            currentIndex += 1
+                            mapEntryCount += 1
                         End If
 
                 End Select
@@ -184,9 +183,8 @@ Public Class FirmwareUpdateResult
     End Sub
 
     Private Sub LoadFirmwarePackage()
-        Dim TempDir As String = ""
+        Dim configPath As String = ""
         Dim i As Integer
-        Dim ModuleType As String
         Dim ModuleBitMask As Integer
         Dim WorkString As String
         Dim j As Integer
@@ -194,7 +192,7 @@ Public Class FirmwareUpdateResult
         Dim image_res As Bitmap
 
         If ComboBox1.SelectedIndex >= 0 Then
-            TempDir = "\0"
+            configPath = "\0"
         Else
             Exit Sub
         End If
@@ -209,15 +207,15 @@ Public Class FirmwareUpdateResult
 
             For Each entry As ZipArchiveEntry In archive.Entries
                 If String.Compare(entry.Name, FIRMWARE_CONFIG_FILE, True) = 0 Then
-                    TempDir = Path.Combine(mIniVar.TempDir & "\Firmware", entry.Name)
+                    configPath = Path.Combine(mIniVar.TempDir & "\Firmware", entry.Name)
                     ' ExtractToFile without overwrite throws if the target exists, so a leftover
                     ' copy is removed first.
-                    If File.Exists(TempDir) Then
-                        File.Delete(TempDir)
+                    If File.Exists(configPath) Then
+                        File.Delete(configPath)
                     End If
 
-                    entry.ExtractToFile(TempDir)
-                    ReadFirmwareConfigFile(TempDir)
+                    entry.ExtractToFile(configPath)
+                    ReadFirmwareConfigFile(configPath)
 
                     Exit For
                 End If
@@ -239,9 +237,9 @@ Public Class FirmwareUpdateResult
                             ' Result -1 shows no image, 0 a cross and 1 a check.
                             If (result = -1) Then
                                 image_res = My.Resources.vuoto
-                            ElseIf result = 0 Then
+                            ElseIf result = INIT_RESULT Then
                                 image_res = My.Resources.x_ridimensionato_no_sfondo
-                            ElseIf result = 1 Then
+                            ElseIf result = DOWNLOAD_SUCCESS Then
                                 image_res = My.Resources.check_ridimensionato_no_sfondo
                             End If
                             DataGridView1.Rows.Add(.ModuleType, .FileType, .DeviceVersion, image_res)
@@ -263,9 +261,9 @@ Public Class FirmwareUpdateResult
                             result = Form1.getDownloadResult(.FileName)
                             If (result = -1) Then
                                 image_res = My.Resources.vuoto
-                            ElseIf result = 0 Then
+                            ElseIf result = INIT_RESULT Then
                                 image_res = My.Resources.x_ridimensionato_no_sfondo
-                            ElseIf result = 1 Then
+                            ElseIf result = DOWNLOAD_SUCCESS Then
                                 image_res = My.Resources.check_ridimensionato_no_sfondo
                             End If
                             DataGridView1.Rows.Add(.ModuleType, .FileType, .DeviceVersion, image_res)
@@ -277,7 +275,7 @@ Public Class FirmwareUpdateResult
             End If
 
 
-            File.Delete(TempDir)
+            File.Delete(configPath)
 
         End Using
         Me.Cursor = Cursors.Default

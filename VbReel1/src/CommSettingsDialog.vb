@@ -75,7 +75,7 @@ Public Class CommSettingsDialog
         OK_Button.Enabled = False
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerCS1.Tick
+    Private Sub TimerCS1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerCS1.Tick
         Dim m As Byte
         ' Or and And do not short-circuit, so MyTryParseUInt8 runs on every tick.
         OK_Button.Enabled = CheckOffLine.Checked Or ((cboPort.SelectedIndex >= 0 And cboBaud.SelectedIndex >= 0) And MyTryParseUInt8(txtAddress.Text, m))

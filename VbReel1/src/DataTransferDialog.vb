@@ -23,7 +23,7 @@ Public Class DataTransferDialog
     Dim mFileSelect As UShort
     Dim mDelayMsec As Integer
 
-    Private Sub ReloadDataDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DataTransferDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim res As Integer = 0
         Label1.Text = ""
         Label2.Text = ""

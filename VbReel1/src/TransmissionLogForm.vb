@@ -2,12 +2,10 @@ Public Class TransmissionLogForm
     Private mEnaLog As Boolean = True
     Private Sub ResizeObjects()
         '*** Resize (Location) TextBox1
-        Dim NewLoc As New Point(12, 39)
-        TextBox1.Location = NewLoc
+        TextBox1.Location = New Point(12, 39)
 
         '*** Resize (Size) TextBox1
-        Dim NewDim As New Size(Me.Width - 40, Me.Height - 89)
-        TextBox1.Size = NewDim
+        TextBox1.Size = New Size(Me.Width - 40, Me.Height - 89)
     End Sub
 
     Private Sub TransmissionLogForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -24,13 +22,13 @@ Public Class TransmissionLogForm
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' Holds the enable state last applied, so the controls change only when capture is paused
         ' or resumed.
-        Static okNewData As Boolean = False
+        Static appliedEna As Boolean = False
         Dim okText As Boolean, okEna As Boolean
         Dim s As String
 
 
         okText = False
-        okEna = okNewData
+        okEna = appliedEna
 
         ' Drains every pending line in one tick while capture is on; a zero return means nothing
         ' is waiting. Nothing is read while paused.
@@ -61,7 +59,7 @@ Public Class TransmissionLogForm
 
         ' Export, Copy and the context menu are available only while capture is paused.
         okEna = Not mEnaLog
-        If okEna <> okNewData Then
+        If okEna <> appliedEna Then
             ExportLog_Button.Enabled = okEna
             CopyLog_Button.Enabled = okEna
             If okEna Then
@@ -69,7 +67,7 @@ Public Class TransmissionLogForm
             Else
                 TextBox1.ContextMenuStrip = Nothing
             End If
-            okNewData = okEna
+            appliedEna = okEna
         End If
     End Sub
 
@@ -105,7 +103,7 @@ Public Class TransmissionLogForm
         End If
     End Sub
 
-    Private Sub ExportToFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportToolStripMenuItem.Click
+    Private Sub ExportToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportToolStripMenuItem.Click
         ExportLog_Button_Click(sender, e)
     End Sub
 
@@ -116,7 +114,7 @@ Public Class TransmissionLogForm
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles CopyToolStripMenuItem.Click
+    Private Sub CopyToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CopyToolStripMenuItem.Click
         CopyLog_Button_Click(sender, e)
     End Sub
 

@@ -1,6 +1,4 @@
-Imports VbReel1.Actions
 Imports System.Threading
-Imports VbReel1.Actions.Uploads
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -48,7 +46,7 @@ Partial Public Class Form1
 
 #Region "MainForm"
 
-    Private Sub Button1_Click_1(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         If (DataGridView1.Rows.Count > 0) Then
             Dim fileDlg As New SaveFileDialog()
             fileDlg.Filter = "CSV Files|*.csv|All Files|*.*"
@@ -88,7 +86,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ButtonBar1_Click(sender As System.Object, e As System.EventArgs) Handles ButtonBar1.Click
-        ToolStripMenuItem3_Click(sender, e)
+        ReadDataMenuItem3_Click(sender, e)
     End Sub
 
     Private Sub ButtonBar2_Click(sender As System.Object, e As System.EventArgs) Handles ButtonBar2.Click
@@ -206,7 +204,6 @@ Partial Public Class Form1
         Dim group As String = ""
         Dim selected As Boolean
         Dim index As Integer = 0
-        Dim dlgIndex As Integer = 0
         Dim diffCount As Integer = 0
         Dim errCount As Integer = 0
         Dim setVal As String = ""
@@ -226,7 +223,6 @@ Partial Public Class Form1
                 ' compare, and no partial difference list is shown.
                 If (readLen = 1) Then
                     readVal = ZalvoviaLib.Trim0(dummy)
-                    dlgIndex = dlgIndex + 1
                     ' For size 10 the default is converted with GetOrdValue so it is compared in
                     ' the same form as the read value.
                     If (varSize = 10) Then

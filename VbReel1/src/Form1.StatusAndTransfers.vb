@@ -297,7 +297,7 @@ Partial Public Class Form1
     ''' One button both connects and disconnects. The port is closed and OffLine set first in either
     ''' case, so a failed connect leaves the tool off-line.
     ''' </summary>
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles TestConnButton.Click
+    Private Sub TestConnButton_Click(sender As Object, e As EventArgs) Handles TestConnButton.Click
 
         ZALVOVIA_Close()
         mIniVar.OffLine = True
@@ -345,9 +345,7 @@ Partial Public Class Form1
     ' Show preferences
     Private Sub PreferencesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PreferencesToolStripMenuItem.Click
         Dim myOptions As OptionsDialog = New OptionsDialog
-        Dim DialogResult As DialogResult
-        DialogResult = myOptions.ShowDialog()
-        If DialogResult = Windows.Forms.DialogResult.OK Then
+        If myOptions.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Me.Cursor = Cursors.WaitCursor
             UpdateMenuTreeTexts()
             IniSave()

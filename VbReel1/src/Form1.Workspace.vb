@@ -318,7 +318,6 @@ Partial Public Class Form1
         Dim ReadVal As String
         Dim ReadOnnly As Boolean
         Dim n As Integer = 0
-        Dim nOkCount As Integer = 0
         Dim nDiffers As Integer = 0
         Dim nErrors As Integer = 0
         Dim VarList As String = ""
@@ -332,7 +331,6 @@ Partial Public Class Form1
                 Dim s3 As String = Space(256)
                 If ZALVOVIA_ReadValue(VarKey, Vread, s3) = 1 Then
                     ReadVal = Trim0(s3)
-                    nOkCount += 1
                     If (Not CompareDataValue(s, ReadVal, Vread)) Then
                         ' Each record is group;name;0xKEY;type;memory value;device value, and
                         ' records are joined by "|". The file compare below puts the device value

@@ -241,7 +241,7 @@ Partial Public Class Form1
 #Region "Device Data"
 
     ' Read Data from Device
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ReadDataMenuItem3.Click
+    Private Sub ReadDataMenuItem3_Click(sender As Object, e As EventArgs) Handles ReadDataMenuItem3.Click
         SuspendSupervisionData()
         UpdateDeviceData()
         RedrawEditablePanel()

@@ -279,7 +279,7 @@ Partial Public Class Form1
 
     Private Sub TabControl1_ChangePage(sender As System.Object, e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         ' Supervision runs only while the third tab is selected. Leaving it pauses supervision.
-        If TabControl1.SelectedIndex = 2 Then
+        If TabControl1.SelectedIndex = eIdxMenusTab Then
             StartSupervisionCommunication()
         Else
             DeviceXml.SuspendSupervisionData()

@@ -120,11 +120,11 @@ Partial Public Class Form1
         ' the image unchanged.
         If i = 0 Then : t = TXLedStrip1 : Else : t = RXLedStrip1 : End If
         Select Case c
-            Case 0
+            Case LedColor.GRAY
                 t.Image = My.Resources.led_drk_80
-            Case 1
+            Case LedColor.GREEN
                 t.Image = My.Resources.led_grn_80
-            Case 2
+            Case LedColor.RED
                 t.Image = My.Resources.led_red_80
         End Select
     End Sub
@@ -149,7 +149,7 @@ Partial Public Class Form1
         Dim Result As UInteger
 
         ' Type 0 reads the pending list; any other value reads the historical list.
-        If nTypeID = 0 Then
+        If nTypeID = ALARM_TYPE.active Then
             Result = ZALVOVIA_ReadPendingAlarmList(AlarmList2)
         Else
             Result = ZALVOVIA_ReadHistoricalAlarmList(AlarmList2)
@@ -166,7 +166,7 @@ Partial Public Class Form1
     Private Sub TreeView1_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TreeView1.AfterSelect
         ' Only nodes drawn in WindowText colour open an editable panel; other nodes are ignored.
         If TreeView1.SelectedNode.ForeColor = SystemColors.WindowText Then
-            If TabControl1.SelectedIndex <> 2 Then TabControl1.SelectedIndex = 2
+            If TabControl1.SelectedIndex <> eIdxMenusTab Then TabControl1.SelectedIndex = eIdxMenusTab
             CreateEditablePanel(CInt(e.Node.Tag))
             ' Supervision runs only for nodes that request it; otherwise it is suspended.
             If checkSupervisionRequest(e.Node.Tag) Then
@@ -233,7 +233,7 @@ Partial Public Class Form1
 
         ' The pending list is reloaded only after a successful acknowledge.
         If lRefreshFlag Then
-            UpdateAlarmList(0)
+            UpdateAlarmList(ALARM_TYPE.active)
         End If
     End Sub
 
@@ -248,7 +248,7 @@ Partial Public Class Form1
             End If
         End If
         If lRefreshFlag Then
-            UpdateAlarmList(0)
+            UpdateAlarmList(ALARM_TYPE.active)
         End If
     End Sub
 
@@ -282,7 +282,7 @@ Partial Public Class Form1
         End If
 
         If lRefreshFlag Then
-            UpdateAlarmList(1)
+            UpdateAlarmList(ALARM_TYPE.history)
         End If
 
     End Sub
@@ -327,7 +327,7 @@ Partial Public Class Form1
         ZALVOVIA_SetIniVar("Save Read Vars", "0")
         Cursor = Cursors.WaitCursor
         Do While GetVar(n, VarGroup, VarName, tmp, VarKey, VarType, s, ReadOnnly)
-            If (Not ReadOnnly) And (VarType <> 13) Then
+            If (Not ReadOnnly) And (VarType <> DataObjectType.T_FUNCTION) Then
                 Dim s3 As String = Space(256)
                 If ZALVOVIA_ReadValue(VarKey, Vread, s3) = 1 Then
                     ReadVal = Trim0(s3)
@@ -449,11 +449,9 @@ ConnStart:
                                 & "Found Device: " & FormatDeviceName(Dlg.DeviceID, "", Dlg.DeviceVersion)
                     End If
                     If Len(s) > 0 Then
-                        ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the Yes/No/Cancel button
-                        ' set, which is why the cases test Yes, No and Cancel. Yes adopts the
-                        ' found identity and runs data setup, No reopens the settings dialog, and
-                        ' Cancel clears the identity.
-                        Select Case MsgBox(s & vbCr & vbCr & "Proceed anyway?", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, "Device Mismatch Error")
+                        ' Yes adopts the found identity and runs data setup, No reopens the
+                        ' settings dialog, and Cancel clears the identity.
+                        Select Case MsgBox(s & vbCr & vbCr & "Proceed anyway?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, "Device Mismatch Error")
                             Case MsgBoxResult.Yes
                                 mIniVar.DeviceID = Dlg.DeviceID
                                 mIniVar.DeviceName = Dlg.DeviceName
@@ -486,7 +484,7 @@ ConnStart:
                 If Len(s) > 0 Then
                     ' This uses the same Yes/No/Cancel set as above. Here the found identity comes
                     ' from the string the device returned, not from the settings dialog.
-                    Select Case MsgBox(s & vbCr & vbCr & "Proceed anyway?", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Question, "Device Mismatch Error")
+                    Select Case MsgBox(s & vbCr & vbCr & "Proceed anyway?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, "Device Mismatch Error")
                         Case MsgBoxResult.Cancel
                             GoTo ConnFailure
                         Case MsgBoxResult.Yes

@@ -118,13 +118,13 @@ Partial Public Class Form1
                 text2Send.ShowDialog()
                 If (text2Send.DialogResult = Windows.Forms.DialogResult.OK) Then
                     Dim fileToUpload As String = ""
-                    Dim loginFileName As String = ""
-                    Dim loginNodeName As String = ""
+                    Dim protocol As String = ""
+                    Dim fileFilter As String = ""
                     Dim request As New DataTransferDialog()
                     Dim fileType_ As UShort
                     Dim fileSize_ As UShort
                     text2Send.GetFile(fileToUpload, fileType_, fileSize_)
-                    request.SendFile(fileToUpload, fileType_, loginFileName, loginNodeName, fileSize_)
+                    request.SendFile(fileToUpload, fileType_, protocol, fileFilter, fileSize_)
                     request.ShowDialog()
                     If (request.DialogResult <> Windows.Forms.DialogResult.OK) Then
                         ServiceFunctions.ErrorBox2("Error uploading File", fileToUpload)
@@ -136,13 +136,13 @@ Partial Public Class Form1
             text2Send.ShowDialog()
             If (text2Send.DialogResult = Windows.Forms.DialogResult.OK) Then
                 Dim fileToUpload As String = ""
-                Dim loginFileName As String = ""
-                Dim loginNodeName As String = ""
+                Dim protocol As String = ""
+                Dim fileFilter As String = ""
                 Dim request As New DataTransferDialog()
                 Dim fileType_ As UShort
                 Dim fileSize_ As UShort
                 text2Send.GetFile(fileToUpload, fileType_, fileSize_)
-                request.SendFile(fileToUpload, fileType_, loginFileName, loginNodeName, fileSize_)
+                request.SendFile(fileToUpload, fileType_, protocol, fileFilter, fileSize_)
                 request.ShowDialog()
                 If (request.DialogResult <> Windows.Forms.DialogResult.OK) Then
                     ServiceFunctions.ErrorBox2("Error uploading File", fileToUpload)
@@ -195,43 +195,43 @@ Partial Public Class Form1
 
     Private Sub WithXMLDefaultsToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles WithXMLDefaultsToolStripMenuItem.Click
         Dim varId As UShort
-        Dim varSize As UShort
+        Dim readType As UShort
         Dim varType As UShort
         Dim defVal As String = ""
         Dim readVal As String
         Dim comment As String = ""
         Dim varName As String = ""
         Dim group As String = ""
-        Dim selected As Boolean
+        Dim isReadOnly As Boolean
         Dim index As Integer = 0
         Dim diffCount As Integer = 0
         Dim errCount As Integer = 0
-        Dim setVal As String = ""
+        Dim valueList As String = ""
         ' Set to "0" while the compare reads values and set back to "1" after the loop.
         ZalvoviaLib.ZALVOVIA_SetIniVar("Save Read Vars", "0")
         Cursor = Cursors.WaitCursor
-        While (DeviceXml.GetVarDefault(index, group, varName, comment, varId, varType, defVal, selected))
-            ' Only unselected entries whose type is not 13 are read and compared. The index still
-            ' advances for skipped entries.
-            If ((Not selected) And (varType <> 13)) Then
-                Dim readLen As Integer
+        While (DeviceXml.GetVarDefault(index, group, varName, comment, varId, varType, defVal, isReadOnly))
+            ' Only writable entries that are not functions (T_FUNCTION) are read and compared.
+            ' The index still advances for skipped entries.
+            If ((Not isReadOnly) And (varType <> DataObjectType.T_FUNCTION)) Then
+                Dim readResult As Integer
                 ' This is a 256-character buffer that ZALVOVIA_ReadValue fills. Trim0 cuts the text
                 ' taken from it.
-                Dim dummy As String = Space(256)
-                readLen = ZalvoviaLib.ZALVOVIA_ReadValue(varId, varSize, dummy)
+                Dim readBuf As String = Space(256)
+                readResult = ZalvoviaLib.ZALVOVIA_ReadValue(varId, readType, readBuf)
                 ' Only a return of 1 counts as a good read. Any other value stops the whole
                 ' compare, and no partial difference list is shown.
-                If (readLen = 1) Then
-                    readVal = ZalvoviaLib.Trim0(dummy)
-                    ' For size 10 the default is converted with GetOrdValue so it is compared in
-                    ' the same form as the read value.
-                    If (varSize = 10) Then
+                If (readResult = 1) Then
+                    readVal = ZalvoviaLib.Trim0(readBuf)
+                    ' For an enum (T_ENUM) the default is converted with GetOrdValue so it is compared
+                    ' in the same form as the read value.
+                    If (readType = DataObjectType.T_ENUM) Then
                         defVal = DeviceXml.GetOrdValue(defVal)
                     End If
-                    If (Not DeviceXml.CompareDataValue(defVal, readVal, varSize)) Then
+                    If (Not DeviceXml.CompareDataValue(defVal, readVal, readType)) Then
                         ' Records are separated by "|" and fields by ";" in the order group, name,
                         ' id, type, default, read. For example, id 4660 is written as "0x1234".
-                        setVal = setVal & IIf(diffCount = 0, "", "|") & group & ";" & varName & ";0x" & Hex(varId) & ";" & DeviceXml.TypeName(varType) & ";" & defVal & ";" & readVal
+                        valueList = valueList & IIf(diffCount = 0, "", "|") & group & ";" & varName & ";0x" & Hex(varId) & ";" & DeviceXml.TypeName(varType) & ";" & defVal & ";" & readVal
                         diffCount = diffCount + 1
                     End If
                 Else
@@ -250,7 +250,7 @@ Partial Public Class Form1
                 AutoCloseDialog.MsgBoxEx("No difference found", MsgBoxStyle.Information, "Compare Data", 3)
             Else
                 Dim dlg As New DataCompareDialog
-                dlg.ValueList = setVal
+                dlg.ValueList = valueList
                 dlg.DataSource = DataCompareDialog.CompareDataSource.FROM_XML_DEFAULTS
                 dlg.ShowDialog()
             End If

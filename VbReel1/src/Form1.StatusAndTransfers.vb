@@ -378,9 +378,9 @@ Partial Public Class Form1
         Dim FWFile As String
         Dim FWProtocol As String
         Dim FWFilter As String
-        Dim FWIndex As UInt16
+        Dim FWFileSelect As UInt16
         Dim FileIndex As Integer
-        Dim FWVersion As UInt16
+        Dim FWFileId As UInt16
         'Make sure we do not get any responses
         SuspendSupervisionData()
         Dim FWUpdate As New FirmwareUpdateDialog
@@ -390,11 +390,11 @@ Partial Public Class Form1
             FWProtocol = ""
             FWFilter = ""
             FileIndex = 0
-            FWIndex = 0
+            FWFileSelect = 0
             ' downloadResult gets one entry per file tried. The loop stops at the first failed
             ' file, so the last entry shows whether every file before it succeeded.
             nOfDownload = 0
-            Do While FWUpdate.GetFile(FileIndex, FWFile, FWVersion, FWProtocol, FWFilter, FWIndex)
+            Do While FWUpdate.GetFile(FileIndex, FWFile, FWFileId, FWProtocol, FWFilter, FWFileSelect)
                 ' The delay dialog runs between files, not before the first. Cancelling it stops
                 ' the remaining files without adding a result entry.
                 If FileIndex > 0 Then
@@ -403,7 +403,7 @@ Partial Public Class Form1
                         Exit Do
                     End If
                 End If
-                If Not ShowFileTransferDialog(FWFile, FWVersion, FWProtocol, FWFilter, FWIndex) Then
+                If Not ShowFileTransferDialog(FWFile, FWFileId, FWProtocol, FWFilter, FWFileSelect) Then
                     downloadResult(nOfDownload) = New FW_DOWNLOAD_RESULT
                     downloadResult(nOfDownload).FileName = FWFile
                     downloadResult(nOfDownload).Result = INIT_RESULT
@@ -505,12 +505,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub SaveDataAsMenuItem4_Click(sender As Object, e As EventArgs) Handles SaveDataAsMenuItem4.Click
-        Dim MyOpenFileDialog As New SaveFileDialog()
-        MyOpenFileDialog.Filter = "CSV Files|*.csv|All Files|*.*"
-        MyOpenFileDialog.Title = "Save Device Data File As..."
-        If MyOpenFileDialog.ShowDialog() = DialogResult.OK Then
-            If SaveDeviceDataToFile(MyOpenFileDialog.FileName) Then
-                mIniVar.DataFileName = MyOpenFileDialog.FileName
+        Dim MySaveFileDialog As New SaveFileDialog()
+        MySaveFileDialog.Filter = "CSV Files|*.csv|All Files|*.*"
+        MySaveFileDialog.Title = "Save Device Data File As..."
+        If MySaveFileDialog.ShowDialog() = DialogResult.OK Then
+            If SaveDeviceDataToFile(MySaveFileDialog.FileName) Then
+                mIniVar.DataFileName = MySaveFileDialog.FileName
             End If
         End If
     End Sub
@@ -560,8 +560,8 @@ Partial Public Class Form1
         Try
             Using FileWriter As New System.IO.StreamWriter(FileName)
 
-                Dim mCat As String = ""
-                Dim mDsc As String = ""
+                Dim mName As String = ""
+                Dim mValue As String = ""
                 Dim mSsc As String = ""
                 Dim mVi As String = ""
                 Dim mId As UInt16
@@ -569,10 +569,10 @@ Partial Public Class Form1
                 Dim mRO As Boolean
 
                 Dim index As Integer = 0
-                While GetVar(index, mSsc, mVi, mCat, mId, mTp, mDsc, mRO)
-                    ' One line per variable: device name;mSsc;mVi;0x id;type;mDsc;R/O or R/W. For
+                While GetVar(index, mSsc, mVi, mName, mId, mTp, mValue, mRO)
+                    ' One line per variable: device name;mSsc;mVi;0x id;type;mValue;R/O or R/W. For
                     ' example, id 26 is written as "0x1A".
-                    FileWriter.WriteLine(mIniVar.DeviceName & ";" & mSsc & ";" & mVi & ";0x" & Hex(mId) & ";" & DeviceXml.TypeName(mTp) & ";" & mDsc & ";" & IIf(mRO, "R/O", "R/W"))
+                    FileWriter.WriteLine(mIniVar.DeviceName & ";" & mSsc & ";" & mVi & ";0x" & Hex(mId) & ";" & DeviceXml.TypeName(mTp) & ";" & mValue & ";" & IIf(mRO, "R/O", "R/W"))
                     index += 1
                 End While
             End Using

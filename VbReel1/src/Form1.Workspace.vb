@@ -32,7 +32,7 @@ Partial Public Class Form1
                                 SetConnectionParams(rd.GetAttribute("port"), rd.GetAttribute("baud"), rd.GetAttribute("address"))
                             End With
                         ElseIf (mode = 1) AndAlso (ElementName = "param") Then
-                            Dim Vname As String
+                            Dim Vvalue As String
                             Dim KeyVar As UShort
                             Dim VarType As UShort
                             ' The key-0 call runs once, just before the first param element. A
@@ -42,8 +42,8 @@ Partial Public Class Form1
                             End If
                             MyTryParseUInt16(rd.GetAttribute("internalId"), KeyVar)
                             VarType = XlatType(rd.GetAttribute("type"))
-                            Vname = rd.GetAttribute("value")
-                            ZALVOVIA_SetVarValue(KeyVar, VarType, Vname, 0)
+                            Vvalue = rd.GetAttribute("value")
+                            ZALVOVIA_SetVarValue(KeyVar, VarType, Vvalue, 0)
                             ParamCount += 1
                         End If
                     End If
@@ -525,17 +525,17 @@ OffLineSkip:
     Private Sub FromFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FromFileToolStripMenuItem.Click
 
         Dim FileName As String
-        Dim tmp As String
-        Dim tmp1 As String
-        Dim sw As New OpenFileDialog
+        Dim ReadVal As String
+        Dim ReadBuf As String
+        Dim OpenDlg As New OpenFileDialog
         Dim vlist As String = ""
         Dim nDiffers As Integer = 0
         Dim ix As Integer = 0
 
-        sw.Filter = "CSV Files|*.csv|All Files|*.*"
-        sw.Title = "Compare Device Data with File..."
-        If sw.ShowDialog = DialogResult.OK Then
-            FileName = sw.FileName
+        OpenDlg.Filter = "CSV Files|*.csv|All Files|*.*"
+        OpenDlg.Title = "Compare Device Data with File..."
+        If OpenDlg.ShowDialog = DialogResult.OK Then
+            FileName = OpenDlg.FileName
             ZALVOVIA_SetIniVar("Save Read Vars", "0")
             If File.Exists(FileName) Then
                 Dim sr As StreamReader
@@ -559,14 +559,14 @@ OffLineSkip:
                             ' value. Read-only keys and "Function" entries are not read from the
                             ' device.
                             If Not IsVarReadOnly(MyKey) And s(4) <> "Function" Then
-                                tmp1 = Space(256)
-                                If ZALVOVIA_ReadValue(MyKey, VarType, tmp1) = 1 Then
-                                    tmp = Trim0(tmp1)
-                                    If Not CompareDataValue(s(5), tmp, VarType) Then
+                                ReadBuf = Space(256)
+                                If ZALVOVIA_ReadValue(MyKey, VarType, ReadBuf) = 1 Then
+                                    ReadVal = Trim0(ReadBuf)
+                                    If Not CompareDataValue(s(5), ReadVal, VarType) Then
                                         ' Each record here is group;name;0xKEY;type;device
                                         ' value;file value, the reverse value order of the memory
                                         ' compare.
-                                        vlist &= IIf(nDiffers = 0, "", "|") & s(1) & ";" & s(2) & ";0x" & Hex(MyKey) & ";" & TypeName(VarType) & ";" & tmp & ";" & s(5)
+                                        vlist &= IIf(nDiffers = 0, "", "|") & s(1) & ";" & s(2) & ";0x" & Hex(MyKey) & ";" & TypeName(VarType) & ";" & ReadVal & ";" & s(5)
                                         nDiffers += 1
                                     End If
                                     ix += 1
